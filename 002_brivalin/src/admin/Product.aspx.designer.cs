@@ -1,0 +1,4 @@
+public partial class admin_Product
+{
+    protected global::System.Web.UI.WebControls.GridView GridView1;
+}
