@@ -174,7 +174,7 @@ Public Class frmMain
         Rads.Remove(1)
     End Sub
 
-    Private Sub Speed_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Speed_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Speed.ValueChanged
         Timer1.Interval = CInt(1000 * Speed.Value)
     End Sub
 
