@@ -92,9 +92,9 @@ public class _Default : Page, IRequiresSessionState
                 now = DateTime.Now;
                 time2 = now.AddDays(num3);
             }
-            else if (Convert.ToDateTime(this.GridView2.Rows[this.cxzbios - 1].Cells[3].Text) > DateTime.Now)
+            else if (Convert.ToDateTime(this.GridView2.Rows[0].Cells[3].Text) > DateTime.Now)
             {
-                now = Convert.ToDateTime(this.GridView2.Rows[this.cxzbios - 1].Cells[3].Text);
+                now = Convert.ToDateTime(this.GridView2.Rows[0].Cells[3].Text);
                 time2 = now.AddDays(num3);
             }
             else

@@ -21,6 +21,9 @@ public class Browser
     public string Url = Base;
     public string Location;
 
+    // Under Mono, HttpUtility's first use in the test AppDomain would otherwise swap the test's App.config for System.Web's.
+    static Browser() { System.Web.Util.HttpEncoder.Current = new System.Web.Util.HttpEncoder(); }
+
     public string Get(string path)
     {
         return Send(new Uri(new Uri(Base), path).ToString(), null);
