@@ -24,7 +24,7 @@ $PSQL -d postgres -c "create database brivalin"
 $PSQL -d brivalin -f "$SCHEMA"
 
 dotnet build "$ROOT/stubs/TdsServer" -c Release -v q -nologo >"$DIR/build.log" || { cat "$DIR/build.log"; exit 1; }
-nohup dotnet "$ROOT/stubs/TdsServer/bin/Release/net10.0/TdsServer.dll" "$TDS_PORT" \
+setsid nohup dotnet "$ROOT/stubs/TdsServer/bin/Release/net10.0/TdsServer.dll" "$TDS_PORT" \
   "Host=127.0.0.1;Port=$PGPORT;Username=postgres;Database=brivalin" >"$DIR/tds.log" 2>&1 &
 echo $! >"$DIR/tds.pid"
 for i in $(seq 60); do

@@ -12,7 +12,7 @@ mkdir -p "$run"
 sed -e "s#RUNDIR#$run#g" -e "s#SITEROOT#$root/002_brivalin/src#g" -e "s#SITEPORT#$port#g" -e "s#FCGIPORT#$fcgi#g" \
     "$root/002_brivalin/host/nginx.conf" > "$run/nginx.conf"
 export MONO_IOMAP=all
-nohup fastcgi-mono-server4 --applications=/:"$root/002_brivalin/src" --socket=tcp:127.0.0.1:$fcgi \
+setsid nohup fastcgi-mono-server4 --applications=/:"$root/002_brivalin/src" --socket=tcp:127.0.0.1:$fcgi \
     --logfile="$run/fcgi.log" --loglevels=Standard > "$run/fcgi.out" 2>&1 &
 echo $! > "$run/fcgi.pid"
 nginx -c "$run/nginx.conf"

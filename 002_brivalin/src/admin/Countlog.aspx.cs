@@ -39,7 +39,7 @@ public partial class admin_Countlog : System.Web.UI.Page
             AdoSql sql = new AdoSql();
             System.DateTime dt1 = txtDate1.SelectedDate;
             System.DateTime dt2 = txtDate2.SelectedDate;
-            DataTable dt = sql.readcountlogdate(dt1, dt2, DropDownList1.Text);
+            DataTable dt = sql.readcountlogdate(dt1, dt2.AddDays(1.00), DropDownList1.Text);
             GridView1.DataSource = dt;
             GridView1.DataBind();
 

@@ -27,13 +27,14 @@
             <Columns>
                 <asp:BoundField DataField="id" HeaderText="订单编号" />
                 <asp:BoundField DataField="order_name" HeaderText="用户姓名" />
-                <asp:BoundField DataField="order_phoneid" HeaderText="用户帐号" />
-                <asp:BoundField DataField="order_payment" HeaderText="支付金额" />
-                <asp:BoundField DataField="order_paytype" HeaderText="支付样式" />
-                <asp:BoundField DataField="order_times" HeaderText="下单时间" />
-                <asp:BoundField DataField="order_beizhu" HeaderText="备注" />
+                <asp:BoundField DataField="order_service_day" HeaderText="剩余天数" />
+                <asp:BoundField DataField="order_count" HeaderText="支付金额" />
+                <asp:BoundField DataField="order_rate" HeaderText="带宽" />
+                <asp:BoundField DataField="order_create_time" HeaderText="下单时间" />
+                <asp:BoundField DataField="order_expire" HeaderText="截止日期" />
                 <asp:TemplateField HeaderText="操作">
                     <ItemTemplate>
+                        <asp:HyperLink ID="Edit" runat="server" Text="编辑" NavigateUrl='<%# "afterorderedit.aspx?id=" + Eval("id") %>' />
                     </ItemTemplate>
                     <FooterTemplate>
                         <ew:NavigationPane ID="NavigationPane1" runat="server" CenterPosition="Manual" 
@@ -48,8 +49,11 @@
                         </ew:NavigationPane>
                     </FooterTemplate>
                 </asp:TemplateField>
-                <asp:ButtonField ButtonType="Image" CommandName="DelCmd" HeaderText="删除" 
-                    ImageUrl="../images/shan.bmp" Text="删除1" />
+                <asp:TemplateField HeaderText="删除">
+                    <ItemTemplate>
+                        <asp:ImageButton ID="Del" runat="server" CommandName="DelCmd" CommandArgument='<%# Eval("id") %>' ImageUrl="../images/shan.bmp" />
+                    </ItemTemplate>
+                </asp:TemplateField>
             </Columns>
             <PagerTemplate>
                 <asp:LinkButton ID="lbPrev" runat="server" CommandName="Page" CommandArgument="Prev">上一页</asp:LinkButton>

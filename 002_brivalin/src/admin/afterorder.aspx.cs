@@ -52,7 +52,7 @@ public class admin_afterorder : Page, IRequiresSessionState
             this.GridView1.DataBind();
             try
             {
-                if (base.Session["pageid"] != null)
+                if (base.Session["pageid"] != null && (this.GridView1.PageCount > 1 || this.GridView1.Rows.Count == 0))
                 {
                     ((TextBox) this.GridView1.BottomPagerRow.FindControl("txtGoPage")).Text = (Convert.ToInt32(base.Session["pageid"].ToString()) + 1).ToString();
                     this.Turn_Click(null, null);

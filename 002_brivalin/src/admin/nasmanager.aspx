@@ -1,0 +1,35 @@
+<%@ Page Language="C#" AutoEventWireup="true" CodeBehind="nasmanager.aspx.cs" Inherits="admin_nasmanager" %>
+
+<!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
+<html xmlns="http://www.w3.org/1999/xhtml" >
+<head runat="server">
+    <title>NAS管理</title>
+    <style type="text/css">
+        h1 {
+                background: orange;
+                text-align: center;
+            }
+    </style>
+</head>
+<body>
+    <form id="form1" runat="server">
+    <div align="center">
+        <h1>NAS管理</h1>
+        <asp:GridView ID="GridView1" runat="server" AutoGenerateColumns="False" onrowcommand="GridView1_RowCommand">
+            <Columns>
+                <asp:BoundField DataField="id" HeaderText="编号" />
+                <asp:BoundField DataField="ipaddress" HeaderText="NAS地址" />
+                <asp:BoundField DataField="address" HeaderText="位置" />
+                <asp:TemplateField HeaderText="删除">
+                    <ItemTemplate>
+                        <asp:ImageButton ID="Del" runat="server" CommandName="DelCmd" CommandArgument='<%# Eval("id") %>' ImageUrl="../images/shan.bmp" />
+                    </ItemTemplate>
+                </asp:TemplateField>
+            </Columns>
+        </asp:GridView>
+        <asp:Button ID="Button1" runat="server" Text="添加NAS" onclick="Button1_Click" />
+        &nbsp;<asp:Button ID="Button2" runat="server" Text="返回管理主画面" onclick="Button2_Click" />
+    </div>
+    </form>
+</body>
+</html>
