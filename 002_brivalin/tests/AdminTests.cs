@@ -24,8 +24,6 @@ public class AdminTests
         return name;
     }
 
-    static DataTable Rows(string sql, params object[] values) { return Db.Rows(sql, values); }
-
     static int Id(string sql, params object[] values) { return Convert.ToInt32(Db.Rows(sql, values).Rows[0][0]); }
 
     // A customer (user_inform) looked after by the given administrator; returns its id.
@@ -120,7 +118,7 @@ public class AdminTests
         string name = Db.Unique("a");
         b.Post("Button1", "TextBox1", name, "TextBox2", "secret", "DropDownList1", "1");
         Assert.Equal("管理员添加成功!", b.Alert);
-        DataTable row = Rows("select user_password,user_level from admin where user_name=@p0", name);
+        DataTable row = Db.Rows("select user_password,user_level from admin where user_name=@p0", name);
         Assert.Equal(admin_Adminappend.md5("secret", 32), row.Rows[0][0]);
         Assert.Equal(1, Convert.ToInt32(row.Rows[0][1]));
         b.Get("admin/Adminmanger.aspx");
@@ -138,7 +136,7 @@ public class AdminTests
         Assert.Contains(">" + rate + "</option>", b.Html);
         b.Post("Button1", "TextBox1", name, "TextBox2", "30", "DropDownList1", rate, "TextBox4", "99.5", "FreeTextBox1", "<p>It's <b>fast</b></p>");
         Assert.Equal("发布产品成功!", b.Alert);
-        DataRow p = Rows("select * from product where product_name=@p0", name).Rows[0];
+        DataRow p = Db.Rows("select * from product where product_name=@p0", name).Rows[0];
         Assert.Equal(rate, p["product_rate"]);
         Assert.Equal(30, Convert.ToInt32(p["product_time"]));
         Assert.Equal(99.5f, Convert.ToSingle(p["product_count"]));
@@ -146,7 +144,7 @@ public class AdminTests
         b.Get("admin/Product.aspx");
         b.Post(Del(b, name));
         Assert.Equal("该发布的产品删除成功！", b.Alert);
-        Assert.Equal(0, Rows("select id from product where product_name=@p0", name).Rows.Count);
+        Assert.Equal(0, Db.Rows("select id from product where product_name=@p0", name).Rows.Count);
     }
 
     [Fact]
@@ -163,11 +161,11 @@ public class AdminTests
         Assert.Contains("value=\"poolA\"", b.Html);
         b.Post("Button1", "TextBox2", "poolB");
         Assert.Equal("地址池更新成功!", b.Alert);
-        Assert.Equal("poolB", Rows("select pool from rate where id=@p0", id).Rows[0][0]);
+        Assert.Equal("poolB", Db.Rows("select pool from rate where id=@p0", id).Rows[0][0]);
         b.Get("admin/adslpool.aspx");
         b.Post(Del(b, rate));
         Assert.Equal("地址池删除成功!", b.Alert);
-        Assert.Equal(0, Rows("select id from rate where id=@p0", id).Rows.Count);
+        Assert.Equal(0, Db.Rows("select id from rate where id=@p0", id).Rows.Count);
     }
 
     [Fact]
@@ -179,11 +177,11 @@ public class AdminTests
         b.Post("Button1");
         b.Post("Button1", "TextBox1", "127.0.0.9", "TextBox2", place);
         Assert.Equal("许可NAS接入,添加成功!", b.Alert);
-        Assert.Equal("127.0.0.9", Rows("select ipaddress from nas where address=@p0", place).Rows[0][0]);
+        Assert.Equal("127.0.0.9", Db.Rows("select ipaddress from nas where address=@p0", place).Rows[0][0]);
         b.Get("admin/nasmanager.aspx");
         b.Post(Del(b, place));
         Assert.Equal("该NAS地址接入许可删除成功!", b.Alert);
-        Assert.Equal(0, Rows("select id from nas where address=@p0", place).Rows.Count);
+        Assert.Equal(0, Db.Rows("select id from nas where address=@p0", place).Rows.Count);
     }
 
     [Fact]
@@ -202,11 +200,11 @@ public class AdminTests
             Assert.Equal("更新用户数据成功！", b.Alert);
             Assert.Equal("·40967‖" + renamed + "‖·", notices.Next());
         }
-        DataRow c = Rows("select * from user_inform where id=@p0", id).Rows[0];
+        DataRow c = Db.Rows("select * from user_inform where id=@p0", id).Rows[0];
         Assert.Equal("Wang", c["user_name"]);
         Assert.Equal(renamed, c["user_pppoed"]);
         Assert.Equal("newpw", c["user_password"]);
-        DataRow s = Rows("select * from user_pppoe where id=@p0", service).Rows[0];
+        DataRow s = Db.Rows("select * from user_pppoe where id=@p0", service).Rows[0];
         Assert.Equal(renamed, s["user_name"]);
         Assert.Equal("newpw", s["user_password"]);
     }
@@ -221,7 +219,7 @@ public class AdminTests
         b.Get("admin/Useredit.aspx?id=" + id);
         b.Post("Button1", "TextBox6", taken);
         Assert.Equal("帐户名修改是不成功的!", b.Alert);
-        Assert.Equal(account, Rows("select user_pppoed from user_inform where id=@p0", id).Rows[0][0]);
+        Assert.Equal(account, Db.Rows("select user_pppoed from user_inform where id=@p0", id).Rows[0][0]);
     }
 
     [Fact]
@@ -235,12 +233,12 @@ public class AdminTests
         Assert.Contains("<td>" + account + "</td>", b.Html);
         b.Post("Button1", "TextBox8", "20");
         Assert.Equal("进行充值成功！", b.Alert);
-        Assert.Equal(25f, Convert.ToSingle(Rows("select user_count from user_inform where user_pppoed=@p0", account).Rows[0][0]));
-        DataRow log = Rows("select * from user_countlog where username=@p0", account).Rows[0];
+        Assert.Equal(25f, Convert.ToSingle(Db.Rows("select user_count from user_inform where user_pppoed=@p0", account).Rows[0][0]));
+        DataRow log = Db.Rows("select * from user_countlog where username=@p0", account).Rows[0];
         Assert.Equal("admin", log["manager"]);
         Assert.Equal(20f, Convert.ToSingle(log["count"]));
         b.Get("admin/Countlog.aspx");
-        GoTo(b, PageOf(Rows("select id from user_countlog where indate>=@p0 and manager='admin'", DateTime.Today), Convert.ToInt32(log["id"])));
+        GoTo(b, PageOf(Db.Rows("select id from user_countlog where indate>=@p0 and manager='admin'", DateTime.Today), Convert.ToInt32(log["id"])));
         Assert.NotNull(Row(b, Convert.ToInt32(log["id"])));
         b.Get("admin/Usercount.aspx");
         b.Post("Button1", "TextBox6", Db.Unique("none"), "TextBox8", "20");
@@ -262,7 +260,7 @@ public class AdminTests
         b.Post("$GridView1", "__EVENTARGUMENT", "Page$2");
         Assert.Equal(1, Regex.Matches(b.Html, "<td>" + account + "</td>").Count);
         b.Post(Del(b, account));
-        Assert.Equal(10, Rows("select id from user_countlog where username=@p0", account).Rows.Count);
+        Assert.Equal(10, Db.Rows("select id from user_countlog where username=@p0", account).Rows.Count);
         b.Post("Button3", "txtDate1", DateTime.Today.AddDays(1).ToString("yyyy-MM-dd"));
         Assert.DoesNotContain("<td>" + account + "</td>", b.Html);
     }
@@ -284,14 +282,14 @@ public class AdminTests
         for (int i = 0; i < 11; i++)
             Db.Exec("insert into user_order (user_name,begin_date,day,count,rate) values (@p0,@p1,30,10,'r')", account, DateTime.Now);
         int id = Id("select max(id) from user_order where user_name=@p0", account);
-        int page = PageOf(Rows("select id from user_order"), id);
+        int page = PageOf(Db.Rows("select id from user_order"), id);
         var b = Login();
         b.Get("admin/Userorder.aspx");
         GoTo(b, page);
         Assert.NotNull(Row(b, id));
         b.Post(Del(b, id));
         Assert.Equal("删除用户订单成功！", b.Alert);
-        Assert.Equal(0, Rows("select id from user_order where id=@p0", id).Rows.Count);
+        Assert.Equal(0, Db.Rows("select id from user_order where id=@p0", id).Rows.Count);
     }
 
     [Fact]
@@ -311,7 +309,7 @@ public class AdminTests
             b.Post("Button1", "TextBox5", "2030-01-02 03:04:05", "TextBox6", "00-11-22-33-44-55", "DropDownList5", "1");
             Assert.Equal("更新用户服务订单成功!", b.Alert);
             Assert.Equal("·40979‖www.radius-notify.example‖·", notices.Next());
-            DataRow s = Rows("select * from user_pppoe where id=@p0", id).Rows[0];
+            DataRow s = Db.Rows("select * from user_pppoe where id=@p0", id).Rows[0];
             Assert.Equal(new DateTime(2030, 1, 2, 3, 4, 5), s["user_enddate"]);
             Assert.Equal(true, s["user_mac_if"]);
             Assert.Equal("00-11-22-33-44-55", s["user_mac"]);
@@ -323,8 +321,8 @@ public class AdminTests
             Assert.Equal("服务订单成功转为后选订单成功!", b.Alert);
             Assert.Equal("·40979‖www.radius-notify.example‖·", notices.Next());
         }
-        Assert.Equal(0, Rows("select id from user_pppoe where id=@p0", id).Rows.Count);
-        DataRow o = Rows("select * from order_pppoe where order_name=@p0", account).Rows[0];
+        Assert.Equal(0, Db.Rows("select id from user_pppoe where id=@p0", id).Rows.Count);
+        DataRow o = Db.Rows("select * from order_pppoe where order_name=@p0", account).Rows[0];
         Assert.Equal(rate, o["order_rate"]);
         Assert.Equal(true, o["order_mac_if"]);
         Assert.InRange(Convert.ToDouble(o["order_service_day"]), (new DateTime(2030, 1, 2) - DateTime.Now).TotalDays - 1, (new DateTime(2030, 1, 3) - DateTime.Now).TotalDays);
@@ -343,8 +341,8 @@ public class AdminTests
         Assert.Equal("请输入正确的时间格式!", b.Alert);
         b.Post("Button3");
         Assert.Equal("该服务订单已经过期,无需再做停机保号的操作!", b.Alert);
-        Assert.Equal(1, Rows("select id from user_pppoe where id=@p0", id).Rows.Count);
-        Assert.Equal(0, Rows("select id from order_pppoe where order_name=@p0", account).Rows.Count);
+        Assert.Equal(1, Db.Rows("select id from user_pppoe where id=@p0", id).Rows.Count);
+        Assert.Equal(0, Db.Rows("select id from order_pppoe where order_name=@p0", account).Rows.Count);
     }
 
     [Fact]
@@ -361,7 +359,7 @@ public class AdminTests
             Assert.Equal("删除用户服务订单成功！", b.Alert);
             Assert.Equal("·40978‖" + id + "‖·", notices.Next());
         }
-        Assert.Equal(0, Rows("select id from user_pppoe where id=@p0", id).Rows.Count);
+        Assert.Equal(0, Db.Rows("select id from user_pppoe where id=@p0", id).Rows.Count);
     }
 
     [Fact]
@@ -375,7 +373,7 @@ public class AdminTests
             if (last == null || string.CompareOrdinal(name, last) > 0) last = name;
         }
         int id = Id("select id from order_pppoe where order_name=@p0", last);
-        int page = PageOf(Rows("select id from order_pppoe order by order_name asc"), id);
+        int page = PageOf(Db.Rows("select id from order_pppoe order by order_name asc"), id);
         var b = Login();
         b.Get("admin/afterorder.aspx");
         GoToPage(b, page);
@@ -388,11 +386,11 @@ public class AdminTests
         Assert.Contains(last, b.Html);
         b.Post("Button1", "TextBox2", "2031-05-06 07:08:09");
         Assert.Equal("更新成功！", b.Alert);
-        Assert.Equal(new DateTime(2031, 5, 6, 7, 8, 9), Rows("select order_expire from order_pppoe where id=@p0", id).Rows[0][0]);
+        Assert.Equal(new DateTime(2031, 5, 6, 7, 8, 9), Db.Rows("select order_expire from order_pppoe where id=@p0", id).Rows[0][0]);
         b.Get("admin/afterorder.aspx");
         GoToPage(b, page);
         b.Post(Del(b, id));
-        Assert.Equal(0, Rows("select id from order_pppoe where id=@p0", id).Rows.Count);
+        Assert.Equal(0, Db.Rows("select id from order_pppoe where id=@p0", id).Rows.Count);
     }
 
     [Fact]
@@ -409,12 +407,12 @@ public class AdminTests
         string orderName = Db.Unique("o");
         Db.Exec("insert into order_pppoe (order_name,order_expire) values (@p0,@p1)", orderName, DateTime.Now);
         int order = Id("select id from order_pppoe where order_name=@p0", orderName);
-        int page1 = PageOf(Rows("select id from order_pppoe order by order_name asc"), order);
+        int page1 = PageOf(Db.Rows("select id from order_pppoe order by order_name asc"), order);
         b.Get("admin/afterorder.aspx");
         GoToPage(b, page1);
         b.Post(Del(b, order));
         Assert.Equal("只有超级权限才能删除用户,你不能操删除!", b.Alert);
-        Assert.Equal(1, Rows("select id from order_pppoe where id=@p0", order).Rows.Count);
+        Assert.Equal(1, Db.Rows("select id from order_pppoe where id=@p0", order).Rows.Count);
     }
 
     [Fact]
@@ -426,12 +424,12 @@ public class AdminTests
         b.Get("admin/Useredit.aspx?id=" + other);
         Assert.Equal("你不是该客户的管理用户,你只能查看,不能修改该客户信息,!", b.Alert);
         b.Post("Button1", "TextBox1", "Zhao");
-        Assert.Equal("Li", Rows("select user_name from user_inform where id=@p0", other).Rows[0][0]);
+        Assert.Equal("Li", Db.Rows("select user_name from user_inform where id=@p0", other).Rows[0][0]);
         b.Get("admin/Useredit.aspx?id=" + own);
         Assert.Null(b.Alert);
         b.Post("Button1", "TextBox1", "Zhao");
         Assert.Equal("更新用户数据成功！", b.Alert);
-        Assert.Equal(name, Rows("select user_manger from user_inform where id=@p0", own).Rows[0][0]);
+        Assert.Equal(name, Db.Rows("select user_manger from user_inform where id=@p0", own).Rows[0][0]);
     }
 
     [Fact]
@@ -465,6 +463,6 @@ public class AdminTests
         Assert.Equal("请输入完整的用户姓名,为1-20位字符!", b.Alert);
         b.Post("Button1", "TextBox1", "Li", "TextBox6", "x");
         Assert.Equal("输入帐户名为2-20位字符!", b.Alert);
-        Assert.Equal("Li", Rows("select user_name from user_inform where id=@p0", id).Rows[0][0]);
+        Assert.Equal("Li", Db.Rows("select user_name from user_inform where id=@p0", id).Rows[0][0]);
     }
 }
