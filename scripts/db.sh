@@ -19,7 +19,7 @@ stop
 rm -rf "$DIR"; mkdir -p "$DIR"; chown postgres "$DIR"
 runuser -u postgres -- $PGBIN/initdb -D "$DIR/data" -U postgres -A trust -E UTF8 --locale=C.UTF-8 >/dev/null
 runuser -u postgres -- $PGBIN/pg_ctl -D "$DIR/data" -l "$DIR/pg.log" -w \
-  -o "-c listen_addresses=127.0.0.1 -p $PGPORT -c unix_socket_directories=$DIR -c datestyle='iso, mdy'" start >/dev/null
+  -o "-c listen_addresses=127.0.0.1 -p $PGPORT -c unix_socket_directories=$DIR" start >/dev/null
 $PSQL -d postgres -c "create database brivalin"
 $PSQL -d brivalin -f "$SCHEMA"
 

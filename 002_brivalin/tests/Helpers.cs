@@ -4,6 +4,7 @@ using System.Configuration;
 using System.Data;
 using System.Data.SqlClient;
 using System.IO;
+using System.Linq;
 using System.Net;
 using System.Net.Sockets;
 using System.Text;
@@ -119,12 +120,17 @@ public class Browser
 // The site's database, through the connection string the site's own code reads.
 public static class Db
 {
+    static SqlParameter[] Parameters(object[] values)
+    {
+        return values.Select((value, i) => new SqlParameter("@p" + i, value)).ToArray();
+    }
+
     public static DataTable Rows(string sql, params object[] values)
     {
         using (var connection = new SqlConnection(ConfigurationManager.AppSettings["ConnString"]))
         using (var command = new SqlCommand(sql, connection))
         {
-            for (int i = 0; i < values.Length; i++) command.Parameters.AddWithValue("@p" + i, values[i]);
+            command.Parameters.AddRange(Parameters(values));
             var table = new DataTable();
             new SqlDataAdapter(command).Fill(table);
             return table;
@@ -133,13 +139,7 @@ public static class Db
 
     public static void Exec(string sql, params object[] values)
     {
-        using (var connection = new SqlConnection(ConfigurationManager.AppSettings["ConnString"]))
-        using (var command = new SqlCommand(sql, connection))
-        {
-            for (int i = 0; i < values.Length; i++) command.Parameters.AddWithValue("@p" + i, values[i]);
-            connection.Open();
-            command.ExecuteNonQuery();
-        }
+        new brivalin.sql.AdoSql().ExecuteSqlWrite(sql, Parameters(values));
     }
 
     public static string Unique(string prefix)

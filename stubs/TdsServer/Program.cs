@@ -15,13 +15,12 @@ static class Program
 {
     public static string Pg;
 
-    // usage: TdsServer [port] [postgres connection string]; or env TDS_PORT, TDS_PG
+    // usage: TdsServer [port] [postgres connection string]
     static void Main(string[] a)
     {
-        int port = int.Parse(a.Length > 0 ? a[0] : Environment.GetEnvironmentVariable("TDS_PORT") ?? "1433");
-        var b = new NpgsqlConnectionStringBuilder(a.Length > 1 ? a[1] : Environment.GetEnvironmentVariable("TDS_PG")
-            ?? "Host=127.0.0.1;Port=5433;Username=postgres;Database=brivalin");
-        if (string.IsNullOrEmpty(b.Options)) b.Options = "-c DateStyle=ISO,MDY"; // dates arrive as MM/dd/yyyy HH:mm:ss
+        int port = int.Parse(a.Length > 0 ? a[0] : "1433");
+        var b = new NpgsqlConnectionStringBuilder(a.Length > 1 ? a[1] : "Host=127.0.0.1;Port=5433;Username=postgres;Database=brivalin");
+        b.Options = "-c DateStyle=ISO,MDY"; // dates arrive as MM/dd/yyyy HH:mm:ss
         Pg = b.ConnectionString;
         var l = new TcpListener(IPAddress.Loopback, port);
         l.Start();
@@ -85,7 +84,7 @@ class Session
     void Handle(byte type, byte status, byte[] d)
     {
         o.SetLength(0);
-        if ((status & 0x18) != 0 && type != 6) { w.Write((byte)0xE3); w.Write((ushort)3); w.Write((byte)18); w.Write((ushort)0); } // reset ack
+        if ((status & 0x18) != 0) { w.Write((byte)0xE3); w.Write((ushort)3); w.Write((byte)18); w.Write((ushort)0); } // reset ack
         switch (type)
         {
             case 18: // PRELOGIN: version, encryption = not supported, instance, MARS off
@@ -94,7 +93,6 @@ class Session
             case 16: int size = Login(d); Send(); pktSize = size; return;
             case 1: Exec(Encoding.Unicode.GetString(d, BitConverter.ToInt32(d, 0), d.Length - BitConverter.ToInt32(d, 0)), null, false); break;
             case 3: Rpc(d); break;
-            case 6: Done(0xFD, 0x20, 0); break; // attention: acknowledge
             default: Error("unsupported TDS message type " + type); Done(0xFD, 2, 0); break;
         }
         Send();
@@ -122,10 +120,8 @@ class Session
     {
         int p = BitConverter.ToInt32(d, 0);
         int nl = BitConverter.ToUInt16(d, p); p += 2;
-        string name = null;
-        if (nl == 0xFFFF) { if (BitConverter.ToUInt16(d, p) != 10) name = "proc id " + BitConverter.ToUInt16(d, p); p += 2; }
-        else { name = Encoding.Unicode.GetString(d, p, nl * 2); p += nl * 2; if (name.EndsWith("sp_executesql", StringComparison.OrdinalIgnoreCase)) name = null; }
-        p += 2; // option flags
+        bool executesql = nl == 0xFFFF && BitConverter.ToUInt16(d, p) == 10; // SqlClient calls sp_executesql by its proc id
+        p += 4; // proc id, option flags
         var vals = new List<KeyValuePair<string, object>>();
         try
         {
@@ -136,73 +132,45 @@ class Session
             }
         }
         catch (Exception e) { Error("parameter: " + e.Message); Done(0xFE, 2, 0); return; }
-        if (name != null || vals.Count == 0) { Error("only sp_executesql is supported, not " + name); Done(0xFE, 2, 0); return; }
+        if (!executesql || vals.Count == 0) { Error("only sp_executesql is supported"); Done(0xFE, 2, 0); return; }
         var prm = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
         for (int i = 2; i < vals.Count; i++) prm[vals[i].Key] = vals[i].Value;
         if (Exec(vals[0].Value as string, prm, true)) { w.Write((byte)0x79); w.Write(0); Done(0xFE, 0, 0); }
     }
 
-    // one parameter value: TYPE_INFO then the value (MS-TDS 2.2.5.4, 2.2.5.5)
+    // one parameter value as SqlClient sends it: TYPE_INFO then the value (MS-TDS 2.2.5.4, 2.2.5.5)
     static object Value(byte[] d, ref int p)
     {
         byte t = d[p++];
         int len;
         switch (t)
         {
-            case 0x1F: return null;
-            case 0x30: return Fixed(0x26, d, ref p, 1);
-            case 0x34: return Fixed(0x26, d, ref p, 2);
-            case 0x38: return Fixed(0x26, d, ref p, 4);
-            case 0x7F: return Fixed(0x26, d, ref p, 8);
-            case 0x32: return Fixed(0x68, d, ref p, 1);
-            case 0x3B: return Fixed(0x6D, d, ref p, 4);
-            case 0x3E: return Fixed(0x6D, d, ref p, 8);
-            case 0x3A: return Fixed(0x6F, d, ref p, 4);
-            case 0x3D: return Fixed(0x6F, d, ref p, 8);
-            case 0x7A: return Fixed(0x6E, d, ref p, 4);
-            case 0x3C: return Fixed(0x6E, d, ref p, 8);
-            case 0x26: case 0x68: case 0x6D: case 0x6E: case 0x6F:
+            case 0x26: case 0x68: case 0x6D: case 0x6F: // intn, bitn, floatn, datetimen
                 p++; len = d[p++];
-                return len == 0 ? null : Fixed(t, d, ref p, len);
-            case 0x6A: case 0x6C: // decimal/numeric: maxlen, precision, scale; sign + magnitude
-                byte scale = d[p + 2]; p += 3; len = d[p++];
                 if (len == 0) return null;
-                var m = new int[4];
-                Buffer.BlockCopy(d, p + 1, m, 0, Math.Min(len - 1, 12));
-                var v = new decimal(m[0], m[1], m[2], d[p] == 0, scale);
-                p += len;
-                return v;
-            case 0xE7: case 0xEF: case 0xA7: case 0xAF: // nvarchar, nchar, varchar, char
+                int i = p; p += len;
+                switch (t)
+                {
+                    case 0x26: return len == 1 ? d[i] : len == 2 ? BitConverter.ToInt16(d, i) : len == 4 ? BitConverter.ToInt32(d, i) : (object)BitConverter.ToInt64(d, i);
+                    case 0x68: return d[i] != 0;
+                    case 0x6D: return len == 4 ? BitConverter.ToSingle(d, i) : (object)BitConverter.ToDouble(d, i);
+                    default: return new DateTime(1900, 1, 1).AddDays(BitConverter.ToInt32(d, i)).AddTicks((long)Math.Round(BitConverter.ToUInt32(d, i + 4) * 100000.0 / 3));
+                }
+            case 0xE7: // nvarchar
                 int max = BitConverter.ToUInt16(d, p); p += 7;
-                var enc = t == 0xE7 || t == 0xEF ? Encoding.Unicode : Encoding.Latin1;
                 if (max != 0xFFFF)
                 {
                     len = BitConverter.ToUInt16(d, p); p += 2;
                     if (len == 0xFFFF) return null;
                     p += len;
-                    return enc.GetString(d, p - len, len);
+                    return Encoding.Unicode.GetString(d, p - len, len);
                 }
                 if (BitConverter.ToUInt64(d, p) == ulong.MaxValue) { p += 8; return null; } // PLP
                 var ms = new MemoryStream();
                 for (p += 8; (len = BitConverter.ToInt32(d, p)) != 0; p += len) { p += 4; ms.Write(d, p, len); }
                 p += 4;
-                return enc.GetString(ms.ToArray());
+                return Encoding.Unicode.GetString(ms.ToArray());
             default: throw new NotSupportedException("TDS type 0x" + t.ToString("X2"));
-        }
-    }
-
-    static object Fixed(byte t, byte[] d, ref int p, int len)
-    {
-        int i = p; p += len;
-        switch (t)
-        {
-            case 0x26: return len == 1 ? d[i] : len == 2 ? BitConverter.ToInt16(d, i) : len == 4 ? BitConverter.ToInt32(d, i) : (object)BitConverter.ToInt64(d, i);
-            case 0x68: return d[i] != 0;
-            case 0x6D: return len == 4 ? BitConverter.ToSingle(d, i) : (object)BitConverter.ToDouble(d, i);
-            case 0x6E: return (len == 4 ? BitConverter.ToInt32(d, i) : (long)BitConverter.ToInt32(d, i) << 32 | BitConverter.ToUInt32(d, i + 4)) / 10000m;
-            default:
-                if (len == 4) return new DateTime(1900, 1, 1).AddDays(BitConverter.ToUInt16(d, i)).AddMinutes(BitConverter.ToUInt16(d, i + 2));
-                return new DateTime(1900, 1, 1).AddDays(BitConverter.ToInt32(d, i)).AddTicks((long)Math.Round(BitConverter.ToUInt32(d, i + 4) * 100000.0 / 3));
         }
     }
 
