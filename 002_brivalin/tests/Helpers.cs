@@ -21,6 +21,7 @@ public class Browser
     public string Html = "";
     public string Url = Base;
     public string Location;
+    public string ContentType;
 
     // Under Mono, HttpUtility's first use in the test AppDomain would otherwise swap the test's App.config for System.Web's.
     static Browser() { System.Web.Util.HttpEncoder.Current = new System.Web.Util.HttpEncoder(); }
@@ -103,6 +104,7 @@ public class Browser
             Url = response.ResponseUri.ToString();
             Html = reader.ReadToEnd();
             Location = response.Headers["Location"];
+            ContentType = response.ContentType;
         }
         // Redirects are followed only within the site; a redirect elsewhere stays in Location.
         if (Location != null && new Uri(new Uri(url), Location).Host == new Uri(Base).Host)

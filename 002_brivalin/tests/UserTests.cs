@@ -8,12 +8,12 @@ using Xunit;
 public class UserTests
 {
     // Registers a new customer at regnet.aspx; the browser is then logged in as that customer.
-    static Browser Register(string user, string pass = "pw1234")
+    static Browser Register(string user, string pass = "pw1234", string name = "n", string address = "a")
     {
         var b = new Browser();
         b.Get("regnet.aspx");
-        b.Post("Button1", "user_pppoed", user, "user_password", pass, "user_password1", pass, "user_name", "n",
-            "user_department", "d", "user_address", "a", "user_telephone", "123", "user_age", "30");
+        b.Post("Button1", "user_pppoed", user, "user_password", pass, "user_password1", pass, "user_name", name,
+            "user_department", "d", "user_address", address, "user_telephone", "123", "user_age", "30");
         return b;
     }
 
@@ -62,9 +62,13 @@ public class UserTests
     public void U2_RegisterCreatesCustomerAndLogsIn()
     {
         string user = Db.Unique("u");
-        var b = Register(user);
+        var b = Register(user, name: "张三丰", address: "北京市海淀区");
         Assert.StartsWith("用户注册成功", b.Alert);
-        Assert.Equal(0f, Convert.ToSingle(One("select user_count from user_inform where user_pppoed=@p0 and user_password='pw1234'", user)));
+        Assert.Contains("charset=utf-8", b.ContentType);
+        DataRow row = Db.Rows("select user_count, user_name, user_address from user_inform where user_pppoed=@p0 and user_password='pw1234'", user).Rows[0];
+        Assert.Equal(0f, Convert.ToSingle(row["user_count"]));
+        Assert.Equal("张三丰", row["user_name"]);
+        Assert.Equal("北京市海淀区", row["user_address"]);
         Assert.Contains(user, b.Get("main.aspx"));
         b.Get("regnet.aspx");
         b.Post("Button2", "user_pppoed", Db.Unique("free"));
