@@ -404,6 +404,11 @@ public class AdminTests
             b.Get("admin/" + page);
             Assert.True(b.Alert == Refused, page);
         }
+        string account = Db.Unique("u");
+        NewCustomer(account, "admin");
+        b.Get("admin/Serviceorderedit.aspx?id=" + NewService(account, NewRate(), DateTime.Now.AddDays(10)));
+        foreach (string select in new[] { "DropDownList1", "DropDownList4", "DropDownList5" })
+            Assert.Matches("<select[^>]*name=\"" + select + "\"[^>]*disabled=\"disabled\"", b.Html);
         string orderName = Db.Unique("o");
         Db.Exec("insert into order_pppoe (order_name,order_expire) values (@p0,@p1)", orderName, DateTime.Now);
         int order = Id("select id from order_pppoe where order_name=@p0", orderName);
