@@ -80,6 +80,7 @@ Public Class Tester
             End Try
 
         Loop
+        RaiseEvent Stopped()
 
     End Sub
 
@@ -478,8 +479,9 @@ Public Class RADIUS_Simulator
         ' Start receiving data
         Try
             ' The callback sets Packet and TotalBytes before signalling, and Communicate reads
-            ' them only after the wait. A wait over 10 seconds throws and is wrapped as "Cannot
-            ' receive data."
+            ' them only after the wait. A wait over 10 seconds, or a receive error, which the
+            ' callback signals with Packet left empty, throws and is wrapped as "Cannot receive
+            ' data."
             Me.allDone.Reset()
             ' Reset the ManualResetEvent
             state = New StateObject
@@ -489,6 +491,7 @@ Public Class RADIUS_Simulator
             ' Set up asynchronous receive
             If allDone.WaitOne(10000, False) = False Then Throw New Exception("Timeout")
             ' Pauses untill a receive is completed. Timeout is set to 10000 ms.
+            If Me.Packet.Length = 0 Then Throw New Exception("No packet")
         Catch ThreadExecption As ThreadInterruptedException
             ' Rethrown unwrapped so Tester's interrupt handler ends its loop without a message
             ' box.
@@ -555,7 +558,8 @@ Public Class RADIUS_Simulator
             Me.allDone.Set()
             ' Allow communicate sub to complete
         Catch Exception As SocketException
-            Throw New Exception("Cannot receive data.", Exception)
+            ' Thrown here it would end the process, so the wait is released with Packet empty.
+            Me.allDone.Set()
         End Try
 
     End Sub
@@ -588,9 +592,9 @@ Public Class RADIUS_Simulator
         Dim I As Integer
 
         ' Pad To Multiple of 16
-        If Pass.Length Mod 16 > 0 Then
-            ' Zero-pads to a multiple of 16, e.g. 6 bytes give 16 and 17 give 32. ReDim makes a
-            ' new array for the ByVal parameter, so the caller's PassW stays unpadded.
+        If Pass.Length Mod 16 > 0 OrElse Pass.Length = 0 Then
+            ' Zero-pads to a multiple of 16, e.g. 0 or 6 bytes give 16 and 17 give 32. ReDim makes
+            ' a new array for the ByVal parameter, so the caller's PassW stays unpadded.
             ReDim Preserve Pass((((Pass.Length \ 16) + 1) * 16) - 1)
         End If
 
@@ -598,8 +602,7 @@ Public Class RADIUS_Simulator
         ' b1 = pMD5(s+RA)
         For I = 0 To (Pass.Length \ 16) - 1
             ' Each block's key is MD5 of secret plus the previous cipher block, so blocks depend
-            ' on those before them. C starts as Nothing, which MergeArrays treats as empty. An
-            ' empty password skips the loop, and Nothing is returned.
+            ' on those before them. C starts as Nothing, which MergeArrays treats as empty.
             C = MergeArrays(C, ArrayXOR(ArrayPart(Pass, I * 16, 16), B))
             ' c1 = p1 xor b1
             B = MyMD5.ComputeHash(Me.MergeArrays(Secret, ArrayPart(C, I * 16, 16)))

@@ -688,7 +688,7 @@ Partial Class frmMain
         '
         'btnAccStop
         '
-        Me.HP.SetHelpKeyword(Me.btnAccStop, "Sends an Accounting Stop request to RADIUS server, based on the information from " & _
+        Me.HP.SetHelpString(Me.btnAccStop, "Sends an Accounting Stop request to RADIUS server, based on the information from " & _
                 """General Settings"".")
         Me.btnAccStop.Location = New System.Drawing.Point(208, 168)
         Me.btnAccStop.Name = "btnAccStop"
@@ -699,7 +699,7 @@ Partial Class frmMain
         '
         'btnAccStart
         '
-        Me.HP.SetHelpKeyword(Me.btnAccStart, "Sends an Accounting Start request to RADIUS server, based on the information from" & _
+        Me.HP.SetHelpString(Me.btnAccStart, "Sends an Accounting Start request to RADIUS server, based on the information from" & _
                 " ""General Settings"".")
         Me.btnAccStart.Location = New System.Drawing.Point(208, 136)
         Me.btnAccStart.Name = "btnAccStart"

@@ -219,9 +219,12 @@ Public Class frmMain
             If chkAccStop.Checked Then Rad.SendAccStop()
         Catch Ex As Exception
             ' With e-mail on, a failure does not stop the test. The timer keeps running, and every
-            ' failing tick sends another message.
+            ' failing tick sends another message. A message that cannot be sent is dropped.
             If chkSendEmail.Checked = True Then
-                SendEmailNotification()
+                Try
+                    SendEmailNotification()
+                Catch MailEx As Exception
+                End Try
             Else
                 'Most possibly Radius server does not respond.
                 'So we end here to save time
@@ -328,7 +331,7 @@ Public Class frmMain
             Return False
         End If
         'Check for format
-        Dim re As Regex = New Regex("(([1-2]?\d{1,2}|\*)\." & "([1-2]?\d{1,2}|\*)\.([1-2]?\d{1,2}|\*)\." & "([1-2]?\d{1,2}|\*)|\*)")
+        Dim re As Regex = New Regex("^(([1-2]?\d{1,2}|\*)\." & "([1-2]?\d{1,2}|\*)\.([1-2]?\d{1,2}|\*)\." & "([1-2]?\d{1,2}|\*)|\*)$")
         If re.IsMatch(IP_Address) = False Then
             System.Windows.Forms.MessageBox.Show("A server IP address must be in form of xxx.xxx.xxx.xxx")
             Return False

@@ -25,15 +25,15 @@ Public Class frmValues
     ''' unchanged.
     ''' </summary>
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        If Not IsNumeric(txtSessionTime.Text) Then
+        If Not IsNumeric(txtSessionTime.Text) OrElse Math.Abs(CDbl(txtSessionTime.Text)) > Integer.MaxValue Then
             MsgBox("Invalid Session Time.")
             Return
         End If
-        If Not IsNumeric(txtUpload.Text) Then
+        If Not IsNumeric(txtUpload.Text) OrElse Math.Abs(CDbl(txtUpload.Text)) > Integer.MaxValue Then
             MsgBox("Invalid Upload size.")
             Return
         End If
-        If Not IsNumeric(txtDownload.Text) Then
+        If Not IsNumeric(txtDownload.Text) OrElse Math.Abs(CDbl(txtDownload.Text)) > Integer.MaxValue Then
             MsgBox("Invalid Download Size.")
             Return
         End If

@@ -183,6 +183,17 @@ Public Class LoadTestTests
         Assert.Contains("RADIUS is down", mail.Result)
     End Sub
 
+    <Fact> Sub FailingSendWithMailServerDownKeepsTesting()
+        Dim f = NewForm()
+        f.txtAuthPort.Text = "0" : f.chkAuth.Checked = True : f.chkSendEmail.Checked = True : f.Speed.Value = 0.2D
+        f.txtEmailServer.Text = "127.0.0.1" : f.txtEmailFrom.Text = "a@test" : f.txtEmailTo.Text = "b@test" ' nothing listens on port 25
+        Click(f, "btnStart_Click")
+        Pump(Function() CInt(f.lblAuthRequests.Text) >= 4)
+        Assert.Equal("Stop", f.btnStart.Text)
+        Click(f, "btnStart_Click")
+        Assert.True(CInt(f.lblAuthRequests.Text) >= 4)
+    End Sub
+
     <Fact> Sub R9_ResetCountersZeroesLabels()
         Dim f = NewForm()
         Click(f, "btnSendAuth_Click")
@@ -252,6 +263,16 @@ Public Class LoadTestTests
             Dim sim As New RADIUS_Simulator("127.0.0.1", CType(silent.Client.LocalEndPoint, IPEndPoint).Port, 1813, "loadtest", "loadpass", Secret)
             Assert.Equal("Cannot receive data.", Assert.Throws(Of Exception)(Sub() sim.SendAuthRequest()).Message)
         End Using
+    End Sub
+
+    <Fact> Sub ClosedPortGivesCannotReceiveData()
+        Dim closed As New UdpClient(New IPEndPoint(IPAddress.Loopback, 0))
+        Dim port = CType(closed.Client.LocalEndPoint, IPEndPoint).Port
+        closed.Close()
+        Dim sim As New RADIUS_Simulator("127.0.0.1", port, 1813, "loadtest", "loadpass", Secret)
+        ' Linux reports the ICMP port unreachable to the pending receive only on a connected socket.
+        CType(GetType(RADIUS_Simulator).GetField("MySocket", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(sim), Socket).Connect(IPAddress.Loopback, port)
+        Assert.Equal("Cannot receive data.", Assert.Throws(Of Exception)(Sub() sim.SendAuthRequest()).Message)
     End Sub
 
     <Fact> Sub CountersResetOnRead()
