@@ -101,9 +101,9 @@ public class Default : System.Web.UI.Page, System.Web.SessionState.IRequiresSess
         }
         try
         {
-            HttpCookie Cookie = Request.Cookies["CheckCode"];
-            string CheckCode = Cookie.Value;
-            if (CheckCode.ToLower() != TextBox3.Text.ToLower())
+            string CheckCode = Convert.ToString(Session["CheckCode"]);
+            Session.Remove("CheckCode");
+            if (CheckCode == "" || CheckCode.ToLower() != TextBox3.Text.ToLower())
             {
 
                 Response.Write("<script>alert('验证码不正确，请重新输入! ')</script>");

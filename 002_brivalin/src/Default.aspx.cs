@@ -71,7 +71,15 @@ public class _Default : Page, IRequiresSessionState
         int id = Convert.ToInt32(e.CommandArgument);
         GridViewRow parent = (GridViewRow) ((LinkButton) e.CommandSource).Parent.Parent;
         int index = parent.RowIndex;
-        if (Convert.ToSingle(this.GridView1.Rows[index].Cells[6].Text) > Convert.ToSingle(this.GridView3.Rows[0].Cells[8].Text))
+        // The order and the balance are read afresh: the page's cells may be stale, and the order already bought.
+        DataRow user = new AdoSql().readuser(base.Session["UserSession"].ToString()).Rows[0];
+        DataRow[] order = new AdoSql().readorder(base.Session["UserSession"].ToString()).Select("id=" + id);
+        if (order.Length == 0)
+        {
+            base.Response.Redirect("main.aspx");
+            return;
+        }
+        if (Convert.ToSingle(order[0]["count"]) > Convert.ToSingle(user["user_count"]))
         {
             base.Response.Write("<script>alert('对不起，你的金额不足，请充值再购买！')</script>");
         }
@@ -82,9 +90,9 @@ public class _Default : Page, IRequiresSessionState
             this.GridView2.DataSource = table;
             this.GridView2.DataBind();
             this.cxzbios = table.Rows.Count;
-            string text = this.GridView3.Rows[0].Cells[6].Text;
-            string text2 = this.GridView3.Rows[0].Cells[7].Text;
-            int num3 = Convert.ToInt16(this.GridView1.Rows[index].Cells[3].Text);
+            string text = user["user_pppoed"].ToString();
+            string text2 = user["user_password"].ToString();
+            int num3 = Convert.ToInt16(order[0]["day"]);
             DateTime now = DateTime.Now;
             DateTime time2 = DateTime.Now;
             if (this.cxzbios == 0)
@@ -102,14 +110,14 @@ public class _Default : Page, IRequiresSessionState
                 now = DateTime.Now;
                 time2 = now.AddDays(num3);
             }
-            string text3 = this.GridView1.Rows[index].Cells[5].Text;
-            float num4 = Convert.ToSingle(this.GridView1.Rows[index].Cells[6].Text);
+            string text3 = order[0]["rate"].ToString();
+            float num4 = Convert.ToSingle(order[0]["count"]);
             AdoSql sql4 = new AdoSql();
-            sql4.ExecuteSqlWrite(string.Concat(new object[] { "insert user_pppoe (user_name,user_password,user_begindate,user_enddate,user_rate,order_count,user_framedipaddress_if,user_mac_if,user_nasportid_if,user_router_if) values ('", text, "','", text2, "','", now, "','", time2, "','", text3, "','", num4, "','", 0, "','", 0, "','", 0, "','", 0, "')" }));
+            sql4.ExecuteSqlWrite("insert user_pppoe (user_name,user_password,user_begindate,user_enddate,user_rate,order_count,user_framedipaddress_if,user_mac_if,user_nasportid_if,user_router_if) values (@user_name,@user_password,@begindate,@enddate,@rate,@count,'0','0','0','0')", new SqlParameter[] { new SqlParameter("@user_name", text), new SqlParameter("@user_password", text2), new SqlParameter("@begindate", now), new SqlParameter("@enddate", time2), new SqlParameter("@rate", text3), new SqlParameter("@count", num4) });
             AdoSql sql5 = new AdoSql();
             sql5.ExecuteSqlWrite("delete from user_order where id=" + id + " and user_name=@username", new SqlParameter[] { new SqlParameter("@username", Convert.ToString(base.Session["UserSession"])) });
             AdoSql sql6 = new AdoSql();
-            sql6.ExecuteSqlWrite(string.Concat(new string[] { "update  user_inform set user_count='", (Convert.ToSingle(this.GridView3.Rows[0].Cells[8].Text) - Convert.ToSingle(this.GridView1.Rows[index].Cells[6].Text)).ToString(), "' where user_pppoed='", this.GridView3.Rows[0].Cells[6].Text, "'" }));
+            sql6.ExecuteSqlWrite("update  user_inform set user_count=user_count-@count where user_pppoed=@user_pppoed", new SqlParameter[] { new SqlParameter("@count", num4), new SqlParameter("@user_pppoed", text) });
             base.Response.Write("<script>alert('购买产品成功,请及时享受您的服务!  ');window.location.href='main.aspx'</script>");
         }
     }
@@ -120,7 +128,7 @@ public class _Default : Page, IRequiresSessionState
 
     protected void Page_Load(object sender, EventArgs e)
     {
-        if (!this.IsPostBack)
+        if (!this.IsPostBack || base.Session["UserSession"] == null)
         {
             AdoSql sql = new AdoSql();
             DataTable dataSource = sql.readproduct();

@@ -83,7 +83,7 @@ public class Useredit : System.Web.UI.Page, System.Web.SessionState.IRequiresSes
     /* 是否为字母、数字、符号 */
     public static bool IsLetterOrNumber(string str)
     {
-        bool reval = Regex.IsMatch(str, @"[!#$%'()+-:;<=>?@^{|}]");
+        bool reval = Regex.IsMatch(str, @"[!#$%'()+\-:;<=>?@^{|}]");
         return reval;
 
     }

@@ -87,7 +87,7 @@ public class CheckCode : Page, IRequiresSessionState
                 str = str + ch.ToString();
             }
         }
-        base.Response.Cookies.Add(new HttpCookie("CheckCode", str));
+        base.Session["CheckCode"] = str;
         return str;
     }
 

@@ -23,12 +23,9 @@ public class countcard : System.Web.UI.Page, System.Web.SessionState.IRequiresSe
 
     protected void Page_Load(object sender, EventArgs e)
     {
-        if (!IsPostBack)
+        if (Session["UserSession"] == null)
         {
-            if (Session["UserSession"] == null)
-            {
-                Response.Redirect("Default.aspx");
-            }
+            Response.Redirect("Default.aspx");
         }
     }
   
@@ -47,9 +44,9 @@ public class countcard : System.Web.UI.Page, System.Web.SessionState.IRequiresSe
             TextBox2.Focus();
             return;
         }
-        HttpCookie Cookie = Request.Cookies["CheckCode"];
-        string CheckCode = Cookie.Value;
-        if (CheckCode.ToLower() != TextBox3.Text.ToLower())
+        string CheckCode = Convert.ToString(Session["CheckCode"]);
+        Session.Remove("CheckCode");
+        if (CheckCode == "" || CheckCode.ToLower() != TextBox3.Text.ToLower())
         {
 
             Response.Write("<script>alert('对不起，验证码不正确，请重新输入！')</script>");
@@ -86,10 +83,10 @@ public class countcard : System.Web.UI.Page, System.Web.SessionState.IRequiresSe
         //修改充值卡为废卡
         brivalin.sql.AdoSql ado2 = new brivalin.sql.AdoSql();
 
-        ado2.ExecuteSqlWrite("update count_card set card_stat='废卡',card_user='" + sessionUser + "',card_usedate='" + System.DateTime.Now + "' where card_number='" + TextBox1.Text.Replace("'", "''") + "'");
+        ado2.ExecuteSqlWrite("update count_card set card_stat='废卡',card_user='" + sessionUser + "',card_usedate=@now where card_number='" + TextBox1.Text.Replace("'", "''") + "'", new System.Data.SqlClient.SqlParameter[] { new System.Data.SqlClient.SqlParameter("@now", System.DateTime.Now) });
         //增加充值日志
         brivalin.sql.AdoSql ado3 = new brivalin.sql.AdoSql();
-        ado3.ExecuteSqlWrite("insert into user_countlog (username,indate,manager,count) values('" + sessionUser + "','" + System.DateTime.Now + "','充值卡','" + dtsd.Rows[0]["card_count"].ToString().Replace("'", "''") + "')");
+        ado3.ExecuteSqlWrite("insert into user_countlog (username,indate,manager,count) values('" + sessionUser + "',@now,'充值卡','" + dtsd.Rows[0]["card_count"].ToString().Replace("'", "''") + "')", new System.Data.SqlClient.SqlParameter[] { new System.Data.SqlClient.SqlParameter("@now", System.DateTime.Now) });
         Response.Write("<script>alert('恭喜您, 充值成功!  ');window.location.href='main.aspx'</script>");
     }
     protected void Button2_Click(object sender, EventArgs e)

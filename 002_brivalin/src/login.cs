@@ -34,9 +34,9 @@ public class login : System.Web.UI.Page, System.Web.SessionState.IRequiresSessio
     protected void LoginCmd_Click(object sender, EventArgs e)
     {
 
-        HttpCookie Cookie = Request.Cookies["CheckCode"];
-        string CheckCode = Cookie.Value;
-        if (CheckCode.ToLower() != TextBox1.Text.ToLower())
+        string CheckCode = Convert.ToString(Session["CheckCode"]);
+        Session.Remove("CheckCode");
+        if (CheckCode == "" || CheckCode.ToLower() != TextBox1.Text.ToLower())
         {
             Session["UserSession"] = null;
             Response.Write("<script>alert('对不起，验证码不正确，请重新输入！')</script>");

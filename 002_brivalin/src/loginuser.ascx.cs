@@ -14,8 +14,9 @@ public partial class loginuser : System.Web.UI.UserControl
     }
     protected void Button1_Click1(object sender, EventArgs e)
     {
-        HttpCookie cookie = Request.Cookies["CheckCode"];
-        if (cookie == null || cookie.Value.ToLower() != checkcode.Text.ToLower())// 不匹配:
+        string code = Convert.ToString(Session["CheckCode"]);
+        Session.Remove("CheckCode");
+        if (code == "" || code.ToLower() != checkcode.Text.ToLower())// 不匹配:
         {
             Session["UserSession"] = null;
             Response.Write("<script>alert('对不起，用户名、密码或者验证码不正确，请重新输入！')</script>");

@@ -99,7 +99,7 @@ public class regnet : System.Web.UI.Page, System.Web.SessionState.IRequiresSessi
 
         if (user_password.Text.Trim().Length < 1 | user_password.Text.Trim().Length > 20)
         {
-            user_pppoed.Focus();
+            user_password.Focus();
             Response.Write("<script>alert('密码必须为1-20个字符才认可!  ')</script>");
             return;
         }
@@ -137,7 +137,7 @@ public class regnet : System.Web.UI.Page, System.Web.SessionState.IRequiresSessi
             brivalin.sql.AdoSql ado1 = new brivalin.sql.AdoSql();
 
             //注册登记提交
-            ado1.ExecuteSqlWrite("insert into  user_inform (user_name,user_department,user_address,user_telephone,user_age,user_sex,user_date,user_pppoed,user_password,user_count) values('" + user_name.Text.ToLower().Replace("'", "''") + "','" + user_department.Text.ToLower().Replace("'", "''") + "','" + user_address.Text.Replace("'", "''") + "','" + user_telephone.Text.Replace("'", "''") + "','" + user_age.Text.Replace("'", "''") + "','" + user_sex.Text.Replace("'", "''") + "','" + System.DateTime.Now + "','" + user_pppoed.Text.Replace("'", "''") + "','" + user_password.Text.Trim().Replace("'", "''") + "','" + 0 + "')");
+            ado1.ExecuteSqlWrite("insert into  user_inform (user_name,user_department,user_address,user_telephone,user_age,user_sex,user_date,user_pppoed,user_password,user_count) values('" + user_name.Text.ToLower().Replace("'", "''") + "','" + user_department.Text.ToLower().Replace("'", "''") + "','" + user_address.Text.Replace("'", "''") + "','" + user_telephone.Text.Replace("'", "''") + "','" + user_age.Text.Replace("'", "''") + "','" + user_sex.Text.Replace("'", "''") + "',@now,'" + user_pppoed.Text.Replace("'", "''") + "','" + user_password.Text.Trim().Replace("'", "''") + "','" + 0 + "')", new System.Data.SqlClient.SqlParameter[] { new System.Data.SqlClient.SqlParameter("@now", System.DateTime.Now) });
             Session["UserSession"] = user_pppoed.Text.ToLower();
             Response.Write("<script>alert('用户注册成功!然后购买充值卡为帐户充值-购买订单服务!  ');window.location.href='main.aspx'</script>");
         }
@@ -195,7 +195,7 @@ public class regnet : System.Web.UI.Page, System.Web.SessionState.IRequiresSessi
     /* 是否为字母、数字、符号 */
     public static bool IsLetterOrNumber(string str)
     {
-        bool reval = Regex.IsMatch(str, @"[!#$%'()+-:;<=>?@^{|}]");
+        bool reval = Regex.IsMatch(str, @"[!#$%'()+\-:;<=>?@^{|}]");
         return reval;
 
     }

@@ -41,8 +41,9 @@ public class showproduct : System.Web.UI.Page, System.Web.SessionState.IRequires
 
     private int GetID()
     {
-        if (Request.QueryString["id"] != null)
-            return int.Parse(Request.QueryString["id"].ToString());
+        int id;
+        if (int.TryParse(Request.QueryString["id"], out id))
+            return id;
         else
             Response.Redirect("default.aspx");
         return 0;
@@ -57,8 +58,7 @@ public class showproduct : System.Web.UI.Page, System.Web.SessionState.IRequires
         string username = System.Convert.ToString(Session["UserSession"]);
         brivalin.sql.AdoSql ado = new brivalin.sql.AdoSql();
         ado.Addorder(username, System.Convert.ToInt16(Label2.Text), System.Convert.ToSingle(Label1.Text), Label5.Text);
-        Response.Write("<script>alert('订购产品成功，只等你购买了！')</script>");
-        Response.Redirect("main.aspx");
+        Response.Write("<script>alert('订购产品成功，只等你购买了！');window.location.href='main.aspx'</script>");
 
     }
     protected void Button2_Click(object sender, EventArgs e)

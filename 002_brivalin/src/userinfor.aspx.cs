@@ -37,11 +37,6 @@ public class userinfor : System.Web.UI.Page, System.Web.SessionState.IRequiresSe
     public static string GetClientIp()
     {
         string UserIP = string.Empty;
-        if (!string.IsNullOrEmpty(HttpContext.Current.Request.ServerVariables["HTTP_VIA"]))
-        {
-            UserIP = Convert.ToString(HttpContext.Current.Request.ServerVariables["HTTP_X_FORWARDED_FOR"]);
-        }
-
         if (string.IsNullOrEmpty(UserIP))
             UserIP = Convert.ToString(HttpContext.Current.Request.ServerVariables["REMOTE_ADDR"]);
         return UserIP;

@@ -17,7 +17,7 @@ public class userreport : System.Web.UI.Page, System.Web.SessionState.IRequiresS
 
     protected void Page_Load(object sender, EventArgs e)
     {
-        if (!IsPostBack)
+        if (!IsPostBack || Session["UserSession"] == null)
         {
             if (Session["UserSession"] != null)
             {

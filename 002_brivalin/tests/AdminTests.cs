@@ -378,6 +378,9 @@ public class AdminTests
         b.Get("admin/afterorder.aspx");
         GoToPage(b, page);
         Assert.NotNull(Row(b, id));
+        string box = Regex.Match(b.Html, "name=\"([^\"]*txtGoPage)\"").Groups[1].Value;
+        b.Post(box.Replace("txtGoPage", "btnGoPage"), box, "x");
+        Assert.NotNull(Row(b, id));
         b.Post(PagerLink(b, "lbPrev"));
         Assert.Null(Row(b, id));
         b.Post(PagerLink(b, "lbNext"));
@@ -418,6 +421,57 @@ public class AdminTests
         b.Post(Del(b, order));
         Assert.Equal("只有超级权限才能删除用户,你不能操删除!", b.Alert);
         Assert.Equal(1, Db.Rows("select id from order_pppoe where id=@p0", order).Rows.Count);
+    }
+
+    // Posts back a page as the super administrator sees it, from browser b, which is another administrator or has no session.
+    static void PostAs(Browser b, string page, Func<Browser, string> control, params string[] fields)
+    {
+        var super = Login();
+        super.Get("admin/" + page);
+        b.Html = super.Html;
+        b.Url = super.Url;
+        b.Post(control(super), fields);
+    }
+
+    [Fact]
+    public void PostBacksCheckedLikeFirstLoads()
+    {
+        var b = Login(NewAdmin(1), "pw");
+        string name = Db.Unique("m"), place = Db.Unique("n"), rate = NewRate(), account = Db.Unique("u");
+        Db.Exec("insert into nas (ipaddress,address) values ('127.0.0.7',@p0)", place);
+        Db.Exec("insert into product (product_name,product_rate,product_count,product_time) values (@p0,@p1,1,1)", place, rate);
+        NewCustomer(account, "admin", 5);
+        int service = NewService(account, rate, DateTime.Now.AddDays(10)), rateId = Id("select id from rate where daikuan=@p0", rate);
+        PostAs(b, "Adminappend.aspx", x => "Button1", "TextBox1", name, "TextBox2", "pw");
+        Assert.Equal(Refused, b.Alert);
+        PostAs(b, "nasadd.aspx", x => "Button1", "TextBox1", "127.0.0.8", "TextBox2", name);
+        PostAs(b, "adslpoolappend.aspx", x => "Button1", "TextBox1", name, "TextBox2", "pool");
+        PostAs(b, "Product_append.aspx", x => "Button1", "TextBox1", name, "TextBox2", "30", "TextBox4", "10");
+        PostAs(b, "adslpooledit.aspx?id=" + rateId, x => "Button1", "TextBox2", name);
+        PostAs(b, "nasmanager.aspx", x => Del(x, place));
+        PostAs(b, "Product.aspx", x => Del(x, place));
+        PostAs(b, "Serviceuserorder.aspx?pppoename=" + account, x => Del(x, service));
+        PostAs(b, "adslpool.aspx", x => Del(x, rate));
+        Assert.Equal(Refused, b.Alert);
+        Assert.Equal(0, Db.Rows("select id from admin where user_name=@p0 union select id from nas where address=@p0 union select id from rate where daikuan=@p0 or pool=@p0 "
+            + "union select id from product where product_name=@p0", name).Rows.Count);
+        Assert.Equal(4, Db.Rows("select id from nas where address=@p0 union all select id from product where product_name=@p0 union all select id from user_pppoe where id=@p1 "
+            + "union all select id from rate where id=@p2", place, service, rateId).Rows.Count);
+        string log = Db.Unique("u");
+        Db.Exec("insert into user_countlog (username,indate,manager,count) values (@p0,@p1,'admin',1)", log, DateTime.Now);
+        b = Login(NewAdmin(0), "pw");
+        PostAs(b, "Countlog.aspx", x => Del(x, log));
+        Assert.Equal("只有超级管理才能使用此功能!", b.Alert);
+        Assert.Equal(1, Db.Rows("select id from user_countlog where username=@p0", log).Rows.Count);
+
+        b = new Browser();
+        PostAs(b, "Usercount.aspx", x => "Button1", "TextBox6", account, "TextBox8", "20");
+        Assert.EndsWith("admin/adminlogin.aspx", b.Url);
+        Assert.Equal(5f, Convert.ToSingle(Db.Rows("select user_count from user_inform where user_pppoed=@p0", account).Rows[0][0]));
+        Db.Exec("insert into order_pppoe (order_name,order_expire) values (@p0,@p1)", name, new DateTime(2030, 1, 1));
+        PostAs(b, "afterorderedit.aspx?id=" + Id("select id from order_pppoe where order_name=@p0", name), x => "Button1", "TextBox2", "2031-01-01");
+        Assert.EndsWith("admin/adminlogin.aspx", b.Url);
+        Assert.Equal(new DateTime(2030, 1, 1), Db.Rows("select order_expire from order_pppoe where order_name=@p0", name).Rows[0][0]);
     }
 
     [Fact]

@@ -61,13 +61,22 @@ public class Browser
         return Send(action == null ? Url : new Uri(new Uri(Url), action).ToString(), body.ToString());
     }
 
-    // The captcha's value is the CheckCode cookie that checkcode.aspx sets.
+    // The captcha's value, read off the image that checkcode.aspx draws; the code itself stays in the session.
     public string Captcha()
     {
         var request = (HttpWebRequest)WebRequest.Create(Base + "checkcode.aspx");
         request.CookieContainer = cookies;
         using (var response = (HttpWebResponse)request.GetResponse())
-            return response.Cookies["CheckCode"].Value;
+        using (var image = new MemoryStream())
+        {
+            response.GetResponseStream().CopyTo(image);
+            return CaptchaReader.ReadCaptcha(image.ToArray());
+        }
+    }
+
+    public void SetCookie(string name, string value)
+    {
+        cookies.Add(new Uri(Base), new Cookie(name, value));
     }
 
     public string Alert

@@ -1,5 +1,7 @@
 using System;
 using System.Data;
+using System.IO;
+using System.Net;
 using System.Text.RegularExpressions;
 using brivalin.sql;
 using Xunit;
@@ -51,11 +53,14 @@ public class UserTests
     }
 
     [Fact]
-    public void U1_CheckCodeIsGifAndSetsCookie()
+    public void U1_CheckCodeIsGifKeptInTheSession()
     {
         var b = new Browser();
         Assert.StartsWith("GIF8", b.Get("checkcode.aspx"));
-        Assert.Matches("^[0-9A-Za-z]{4,}$", b.Captcha());
+        Assert.Matches("^[0-9A-Z]{6}$", b.Captcha());
+        var request = (HttpWebRequest)WebRequest.Create(Browser.Base + "checkcode.aspx");
+        using (var response = request.GetResponse())
+            Assert.DoesNotContain("CheckCode", response.Headers["Set-Cookie"] ?? "");
     }
 
     [Fact]
@@ -118,9 +123,14 @@ public class UserTests
         b.Captcha();
         b.Post("Button1", "username", user, "password", "pw1234", "TextBox3", "wrong");
         Assert.Equal("验证码不正确，请重新输入!", b.Alert);
+        b.SetCookie("CheckCode", "ABC123");
+        b.Post("Button1", "username", user, "password", "pw1234", "TextBox3", "ABC123");
+        Assert.Equal("验证码不正确，请重新输入!", b.Alert);
         b = Login(user, "bad");
         Assert.Equal("请重新输入!", b.Alert);
         Assert.EndsWith("/Default.aspx", b.Url);
+        b.Post("Button1", "password", "pw1234"); // the code typed before, once more
+        Assert.Equal("验证码不正确，请重新输入!", b.Alert);
     }
 
     [Fact]
@@ -176,6 +186,29 @@ public class UserTests
         Assert.Null(One("select id from user_order where user_name=@p0", user));
     }
 
+    // The purchase reads the order and the balance from the database, not from the page, and only with a session.
+    [Fact]
+    public void U6_StalePageBuysOnceAtTheCurrentBalance()
+    {
+        string user = Db.Unique("u");
+        var b = Register(user, "p&w");
+        Db.Exec("update user_inform set user_count=100 where user_pppoed=@p0", user);
+        Order(user, 30, 40, "8M");
+        b.Get("main.aspx");
+        string page = b.Html, buy = "$" + Ctl(b, ">8M<", "LinkButton1");
+        var expired = new Browser { Html = page, Url = b.Url };
+        expired.Post(buy);
+        Assert.EndsWith("/Default.aspx", expired.Url);
+        Db.Exec("update user_inform set user_count=user_count+50 where user_pppoed=@p0", user);
+        b.Post(buy);
+        b.Html = page;
+        b.Post(buy);
+        Assert.Equal(110f, Convert.ToSingle(One("select user_count from user_inform where user_pppoed=@p0", user)));
+        DataTable services = Db.Rows("select user_password from user_pppoe where user_name=@p0", user);
+        Assert.Equal(1, services.Rows.Count);
+        Assert.Equal("p&w", services.Rows[0][0]);
+    }
+
     [Fact]
     public void U6_BalanceTooLowRefused()
     {
@@ -202,7 +235,8 @@ public class UserTests
         var b = Register(user);
         Assert.Contains(product, b.Get("showproduct.aspx?id=" + pid));
         b.Post("Button1");
-        Assert.EndsWith("/main.aspx", b.Url);
+        Assert.Equal("订购产品成功，只等你购买了！", b.Alert);
+        Assert.Contains("window.location.href='main.aspx'", b.Html);
         DataRow o = Db.Rows("select * from user_order where user_name=@p0", user).Rows[0];
         Assert.Equal(60, Convert.ToInt32(o["day"]));
         Assert.Equal(120f, Convert.ToSingle(o["count"]));
@@ -242,6 +276,9 @@ public class UserTests
         b.Captcha();
         Recharge(b, card, "wrong");
         Assert.Equal("对不起，验证码不正确，请重新输入！", b.Alert);
+        b.SetCookie("CheckCode", "ABC123");
+        Recharge(b, card, "ABC123");
+        Assert.Equal("对不起，验证码不正确，请重新输入！", b.Alert);
         Recharge(b, Db.Unique("none"));
         Assert.Equal("对不起，充值卡号不存在，请重新输入！", b.Alert);
         Recharge(b, Card(50, DateTime.Now.AddDays(-1)));
@@ -249,6 +286,9 @@ public class UserTests
         Recharge(b, card);
         Recharge(b, card);
         Assert.Equal("对不起，充值卡号不存在，请重新输入！", b.Alert);
+        var expired = new Browser { Html = b.Html, Url = b.Url };
+        expired.Post("Button1", "TextBox1", Card(50, DateTime.Now.AddDays(30)), "TextBox2", "cp", "TextBox3", "x");
+        Assert.EndsWith("/Default.aspx", expired.Url);
         Assert.Equal(50f, Convert.ToSingle(One("select user_count from user_inform where user_pppoed=@p0", user)));
     }
 
@@ -280,8 +320,11 @@ public class UserTests
         for (int i = 0; i < 12; i++)
             Db.Exec("insert into log (log_user,log_date,log_content) values (@p0,@p1,@p2)", user, DateTime.Now, "entry" + user);
         Assert.Equal(10, Regex.Matches(b.Get("userreport.aspx"), "entry" + user).Count);
+        var expired = new Browser { Html = b.Html, Url = b.Url };
         b.Post("$GridView1", "__EVENTARGUMENT", "Page$2");
         Assert.Equal(2, Regex.Matches(b.Html, "entry" + user).Count);
+        expired.Post("$GridView1", "__EVENTARGUMENT", "Page$2");
+        Assert.EndsWith("/default.aspx", expired.Url);
     }
 
     [Fact]
@@ -294,6 +337,13 @@ public class UserTests
         Assert.Contains("127.0.0.1", html);
         Assert.Contains(user, html);
         Assert.Contains("sp77", html);
+        // Forwarding headers do not stand in for the visitor's own address.
+        Service(Db.Unique("s"), "sp88", DateTime.Now.AddDays(5), "127.0.0.2", 1);
+        var request = (HttpWebRequest)WebRequest.Create(Browser.Base + "userinfor.aspx");
+        request.Headers["Via"] = "1.1 proxy";
+        request.Headers["X-Forwarded-For"] = "127.0.0.2";
+        using (var reader = new StreamReader(request.GetResponse().GetResponseStream()))
+            Assert.DoesNotContain("sp88", reader.ReadToEnd());
     }
 
     [Fact]
@@ -308,6 +358,9 @@ public class UserTests
         b.Url = Browser.Base + "index.aspx";
         b.Html = "";
         b.Post("__VIEWSTATE", "__VIEWSTATE", "");
+        b.SetCookie("CheckCode", "ABC123");
+        b.Post("LoginCmd", "username", user, "password", "old1", "TextBox1", "ABC123");
+        Assert.Equal("对不起，验证码不正确，请重新输入！", b.Alert);
         b.Post("LoginCmd", "username", user, "password", "bad", "TextBox1", b.Captcha());
         Assert.Equal("对不起，用户名、密码不正确，请重新输入！", b.Alert);
         b.Post("LoginCmd", "username", user, "password", "old1", "TextBox1", b.Captcha());
@@ -359,6 +412,10 @@ public class AdoSqlReads
         Assert.True(ado.LoginCheck(name, "pw"));
         Assert.False(ado.LoginCheck(name, "no"));
         Assert.Equal(pppoe, ado.readusername(name).Rows[0]["user_pppoed"]);
+        Assert.Equal(pppoe, ado.readusername("%" + name.Substring(1)).Rows[0]["user_pppoed"]);
+        Assert.Equal(name, ado.readuser("_" + pppoe.Substring(1)).Rows[0]["user_name"]);
+        for (int i = 0; i < 110; i++)
+            ado.LoginCheck(name, "no");
         Assert.Equal(name, ado.readusertel(tel).Rows[0]["user_name"]);
         Assert.Equal("pw", ado.readuserpass(pppoe).Rows[0]["user_password"]);
 
@@ -366,8 +423,18 @@ public class AdoSqlReads
             pppoe, DateTime.Now, DateTime.Now.AddDays(2));
         Assert.Equal(1, ado.findservice(pppoe).Rows.Count);
         Assert.Contains(ado.readonline().Select(), r => pppoe.Equals(r["user_name"]));
-        Assert.Contains(ado.readservicedaoqi(DateTime.Now.AddDays(1), DateTime.Now.AddDays(3)).Select(), r => pppoe.Equals(r["user_pppoed"]) && name.Equals(r["user_name"]));
-        Assert.DoesNotContain(ado.readservicedaoqi(DateTime.Now.AddDays(3), DateTime.Now.AddDays(4)).Select(), r => pppoe.Equals(r["user_pppoed"]));
+        Assert.Equal(1, ado.readservice("%" + pppoe.Substring(1)).Rows.Count);
+        var culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+        System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("en-GB");
+        try
+        {
+            Assert.Contains(ado.readservicedaoqi(DateTime.Now.AddDays(1), DateTime.Now.AddDays(3)).Select(), r => pppoe.Equals(r["user_pppoed"]) && name.Equals(r["user_name"]));
+            Assert.DoesNotContain(ado.readservicedaoqi(DateTime.Now.AddDays(3), DateTime.Now.AddDays(4)).Select(), r => pppoe.Equals(r["user_pppoed"]));
+        }
+        finally
+        {
+            System.Threading.Thread.CurrentThread.CurrentCulture = culture;
+        }
 
         Db.Exec("insert into product (product_name,product_rate,product_count,product_time) values (@p0,@p1,30,15)", name, rate);
         int pid = Convert.ToInt32(Db.Rows("select id from product where product_name=@p0", name).Rows[0][0]);

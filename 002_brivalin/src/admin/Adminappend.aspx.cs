@@ -41,22 +41,20 @@ public class admin_Adminappend : Page, IRequiresSessionState
 
     protected void Page_Load(object sender, EventArgs e)
     {
-        if (!this.IsPostBack)
+        if (base.Session["Useradmin"] != null)
         {
-            if (base.Session["Useradmin"] != null)
+            AdoSql sql = new AdoSql();
+            DataTable table = sql.admincheck(base.Session["Useradmin"].ToString());
+            if (table.Rows[0]["user_level"].ToString() != "0")
             {
-                AdoSql sql = new AdoSql();
-                DataTable table = sql.admincheck(base.Session["Useradmin"].ToString());
-                if (table.Rows[0]["user_level"].ToString() != "0")
-                {
-                    base.Response.Write("<script>alert('权限不够,你不能操作该模块!');window.location.href='manager.aspx'</script>");
-                    return;
-                }
+                base.Response.Write("<script>alert('权限不够,你不能操作该模块!');window.location.href='manager.aspx'</script>");
+                base.Response.End();
+                return;
             }
-            else
-            {
-                base.Response.Redirect("adminlogin.aspx");
-            }
+        }
+        else
+        {
+            base.Response.Redirect("adminlogin.aspx");
         }
     }
 

@@ -13,21 +13,22 @@ public partial class admin_Countlog : System.Web.UI.Page
 {
     protected void Page_Load(object sender, EventArgs e)
     {
+        if (Session["Useradmin"] == null)
+        {
+            Response.Redirect("adminlogin.aspx");
+            return;
+        }
+        //增加用户权限判断
+        if (Session["Useradmin"].ToString() != "admin")
+        {
+            Response.Write("<script>alert('只有超级管理才能使用此功能!  ');window.location.href='manager.aspx'</script>");
+            Response.End();
+            return;
+        }
+
+
         if (!IsPostBack)
         {
-            if (Session["Useradmin"] == null)
-            {
-                Response.Redirect("adminlogin.aspx");
-                return;
-            }
-            //增加用户权限判断
-            if (Session["Useradmin"].ToString() != "admin")
-            {
-                Response.Write("<script>alert('只有超级管理才能使用此功能!  ');window.location.href='manager.aspx'</script>");
-                return;
-            }
-
-
              AdoSql sqlclient = new AdoSql();
             DataTable dtclient = sqlclient.readadminall();
             for (int i = 0; i < dtclient.Rows.Count; i++)

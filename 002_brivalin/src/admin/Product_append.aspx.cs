@@ -28,26 +28,27 @@ public class admin_Product_append : System.Web.UI.Page
     protected void Page_Load(object sender, EventArgs e)
     {
 
+
+        if (Session["Useradmin"] == null)
+        {
+            Response.Redirect("adminlogin.aspx");
+            return;
+
+        }
+
+        AdoSql adomanager = new AdoSql();
+        DataTable dtmanager = adomanager.admincheck(Session["Useradmin"].ToString());
+        if (dtmanager.Rows[0]["user_level"].ToString() != "0")
+        {
+            Response.Write("<script>alert('权限不够,你不能操作该模块!');window.location.href='manager.aspx'</script>");
+            Response.End();
+          return;
+
+
+        }
+
         if (!IsPostBack)
         {
-
-            if (Session["Useradmin"] == null)
-            {
-                Response.Redirect("adminlogin.aspx");
-                return;
-
-            }
-
-            AdoSql adomanager = new AdoSql();
-            DataTable dtmanager = adomanager.admincheck(Session["Useradmin"].ToString());
-            if (dtmanager.Rows[0]["user_level"].ToString() != "0")
-            {
-                Response.Write("<script>alert('权限不够,你不能操作该模块!');window.location.href='manager.aspx'</script>");
-              return;
-
-
-            }
-
             AdoSql adorate = new AdoSql();
             DataTable aa = adorate.readrate();
             for (int i = 0; i < aa.Rows.Count; i++)

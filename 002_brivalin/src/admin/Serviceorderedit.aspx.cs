@@ -36,14 +36,19 @@ public class admin_Serviceorderedit : System.Web.UI.Page
     protected void Page_Load(object sender, EventArgs e)
     {
 
+        if (Session["Useradmin"] == null)
+        {
+            Response.Redirect("adminlogin.aspx");
+            return;
+        }
+
         if (!IsPostBack)
         {
-            if (Session["Useradmin"] == null)
+            if (Request.QueryString["id"] == null)
             {
-                Response.Redirect("adminlogin.aspx");
+                Response.Redirect("Serviceorder.aspx");
                 return;
             }
-
             AdoSql adorate = new AdoSql();
             DataTable aa = adorate.readrate();
             for (int i = 0; i < aa.Rows.Count; i++)
@@ -404,7 +409,7 @@ public class admin_Serviceorderedit : System.Web.UI.Page
         try
         {
             AdoSql adoorder = new AdoSql();
-            adoorder.ExecuteSqlWrite("insert order_pppoe (order_name,order_password,order_service_day,order_count,order_mac_if,order_router_if,order_nasportid_if,order_rate,order_stat,order_expire,order_create_time,order_manager) values('" + TextBox1.Text.Replace("'", "''") + "','" + b_password.Replace("'", "''") + "','" + Convert.ToString(intday) + "','" + Label2.Text.Replace("'", "''") + "','" + DropDownList2.Text + "','" + DropDownList5.Text + "','" + DropDownList3.Text + "','" + DropDownList1.Text + "','生成','" + DateTime.Now.AddDays(31) + "','" + DateTime.Now.ToString() + "','" + Label1.Text.Replace("'", "''") + "')");
+            adoorder.ExecuteSqlWrite("insert order_pppoe (order_name,order_password,order_service_day,order_count,order_mac_if,order_router_if,order_nasportid_if,order_rate,order_stat,order_expire,order_create_time,order_manager) values('" + TextBox1.Text.Replace("'", "''") + "','" + b_password.Replace("'", "''") + "','" + Convert.ToString(intday) + "','" + Label2.Text.Replace("'", "''") + "','" + DropDownList2.Text + "','" + DropDownList5.Text + "','" + DropDownList3.Text + "','" + DropDownList1.Text + "','生成',@expire,@now,'" + Label1.Text.Replace("'", "''") + "')", new SqlParameter[] { new SqlParameter("@expire", DateTime.Now.AddDays(31)), new SqlParameter("@now", DateTime.Now) });
 
 
 

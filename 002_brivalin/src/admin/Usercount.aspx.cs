@@ -25,14 +25,11 @@ public class admin_Usercount : System.Web.UI.Page
 
     protected void Page_Load(object sender, EventArgs e)
     {
-        if (!IsPostBack)
+
+        if (Session["Useradmin"] == null)
         {
+            Response.Redirect("adminlogin.aspx");
 
-            if (Session["Useradmin"] == null)
-            {
-                Response.Redirect("adminlogin.aspx");
-
-            }
         }
        
 
@@ -98,9 +95,8 @@ public class admin_Usercount : System.Web.UI.Page
      adouser.ExecuteSqlWrite("update user_inform set user_count='" + count.ToString() + "' where user_pppoed='" + TextBox6.Text.ToLower().Replace("'", "''") + "'");
         AdoSql adocountlog = new AdoSql();
         adocountlog.ExecuteSqlWrite("insert user_countlog (username,indate,manager,count) values('" + TextBox6.Text.Replace("'", "''") +
-         "','" + DateTime.Now +
-          "','" + Session["Useradmin"].ToString()
-           + "','" + TextBox8.Text + "')"); 
+         "',@now,'" + Session["Useradmin"].ToString()
+           + "','" + TextBox8.Text + "')", new SqlParameter[] { new SqlParameter("@now", DateTime.Now) }); 
           
         TextBox6.Text = "";
         TextBox8.Text = "";

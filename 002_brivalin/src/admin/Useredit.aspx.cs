@@ -13,14 +13,14 @@ public partial class admin_Useredit : System.Web.UI.Page
 {
     protected void Page_Load(object sender, EventArgs e)
     {
+        if (Session["Useradmin"] == null)
+        {
+            Response.Redirect("adminlogin.aspx");
+            return;
+        }
+
         if (!IsPostBack)
         {
-            if (Session["Useradmin"] == null)
-            {
-                Response.Redirect("adminlogin.aspx");
-                return;
-            }
-
             //增加用户权限判断
             AdoSql sqlcli = new AdoSql();
             DataTable dt = sqlcli.readadminall();

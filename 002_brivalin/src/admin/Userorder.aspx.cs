@@ -24,12 +24,12 @@ public class admin_Userorder : System.Web.UI.Page
     {
 
 
+        if (Session["Useradmin"] == null)
+        {
+            Response.Redirect("adminlogin.aspx");
+        }
         if (!IsPostBack)
         {
-            if (Session["Useradmin"] == null)
-            {
-                Response.Redirect("adminlogin.aspx");
-            }
             AdoSql adopro = new AdoSql();
             DataTable dt = adopro.readuserorder();
             GridView1.DataSource = dt;

@@ -25,25 +25,23 @@ public class admin_adslpoolappend : System.Web.UI.Page
     {
 
 
-        if (!IsPostBack)
+
+        if (Session["Useradmin"] == null)
         {
+            Response.Redirect("adminlogin.aspx");
+            return;
+        }
 
-            if (Session["Useradmin"] == null)
-            {
-                Response.Redirect("adminlogin.aspx");
-                return;
-            }
-
-            AdoSql adomanager = new AdoSql();
-            DataTable dtmanager = adomanager.admincheck(Session["Useradmin"].ToString());
-            if (dtmanager.Rows[0]["user_level"].ToString() != "0")
-            {
-                Response.Write("<script>alert('权限不够,你不能操作该模块!');window.location.href='manager.aspx'</script>");
-
-            }
-
+        AdoSql adomanager = new AdoSql();
+        DataTable dtmanager = adomanager.admincheck(Session["Useradmin"].ToString());
+        if (dtmanager.Rows[0]["user_level"].ToString() != "0")
+        {
+            Response.Write("<script>alert('权限不够,你不能操作该模块!');window.location.href='manager.aspx'</script>");
+            Response.End();
 
         }
+
+
 
 
 

@@ -41,20 +41,21 @@ public class admin_adslpooledit : Page, IRequiresSessionState
 
     protected void Page_Load(object sender, EventArgs e)
     {
+        if (base.Session["Useradmin"] == null)
+        {
+            base.Response.Redirect("adminlogin.aspx");
+            return;
+        }
+        AdoSql sql = new AdoSql();
+        DataTable table = sql.admincheck(base.Session["Useradmin"].ToString());
+        if (table.Rows[0]["user_level"].ToString() != "0")
+        {
+            base.Response.Write("<script>alert('权限不够,你不能操作该模块!');window.location.href='manager.aspx'</script>");
+            base.Response.End();
+            return;
+        }
         if (!this.IsPostBack)
         {
-            if (base.Session["Useradmin"] == null)
-            {
-                base.Response.Redirect("adminlogin.aspx");
-                return;
-            }
-            AdoSql sql = new AdoSql();
-            DataTable table = sql.admincheck(base.Session["Useradmin"].ToString());
-            if (table.Rows[0]["user_level"].ToString() != "0")
-            {
-                base.Response.Write("<script>alert('权限不够,你不能操作该模块!');window.location.href='manager.aspx'</script>");
-                return;
-            }
             AdoSql sql2 = new AdoSql();
             DataTable table2 = sql2.readrateid(int.Parse(base.Request.QueryString["id"].ToString()));
             if (table2.Rows.Count == 1)

@@ -39,13 +39,13 @@ public class admin_afterorder : Page, IRequiresSessionState
 
     protected void Page_Load(object sender, EventArgs e)
     {
+        if (base.Session["Useradmin"] == null)
+        {
+            base.Response.Redirect("adminlogin.aspx");
+            return;
+        }
         if (!this.IsPostBack)
         {
-            if (base.Session["Useradmin"] == null)
-            {
-                base.Response.Redirect("adminlogin.aspx");
-                return;
-            }
             AdoSql sql = new AdoSql();
             DataTable dataSource = sql.readafterservice();
             this.GridView1.DataSource = dataSource;
@@ -122,7 +122,12 @@ public class admin_afterorder : Page, IRequiresSessionState
 
     protected void Turn_Click(object sender, EventArgs e)
     {
-        this.GridView1.PageIndex = int.Parse(((TextBox) this.GridView1.BottomPagerRow.FindControl("txtGoPage")).Text) - 1;
+        int page;
+        if (!int.TryParse(((TextBox) this.GridView1.BottomPagerRow.FindControl("txtGoPage")).Text, out page) || page < 1)
+        {
+            return;
+        }
+        this.GridView1.PageIndex = page - 1;
         AdoSql sql = new AdoSql();
         DataTable dataSource = sql.readafterservice();
         this.GridView1.DataSource = dataSource;

@@ -13,13 +13,13 @@ public partial class admin_afterorderedit : System.Web.UI.Page
 {
     protected void Page_Load(object sender, EventArgs e)
     {
+        if (Session["Useradmin"] == null)
+        {
+            Response.Redirect("adminlogin.aspx");
+            return;
+        }
         if (!IsPostBack)
         {
-            if (Session["Useradmin"] == null)
-            {
-                Response.Redirect("adminlogin.aspx");
-                return;
-            }
             if (Request.QueryString["id"] == null)
             {
                 Response.Redirect("afterorder.aspx");

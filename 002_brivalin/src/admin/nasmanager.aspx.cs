@@ -13,23 +13,24 @@ public partial class admin_nasmanager : System.Web.UI.Page
 {
     protected void Page_Load(object sender, EventArgs e)
     {
+        if (Session["Useradmin"] == null)
+        {
+            Response.Redirect("adminlogin.aspx");
+            return;
+        }
+        //增加用户权限判断
+        AdoSql sqllevel = new AdoSql();
+        DataTable dtlevel = sqllevel.admincheck(Session["Useradmin"].ToString());
+        if (dtlevel.Rows[0]["user_level"].ToString() != "0")
+        {
+
+            Response.Write("<script>alert('权限不够,你不能操作该模块!');window.location.href='manager.aspx'</script>");
+            Response.End();
+            return;
+        }
+
         if (!IsPostBack)
         {
-            if (Session["Useradmin"] == null)
-            {
-                Response.Redirect("adminlogin.aspx");
-                return;
-            }
-            //增加用户权限判断
-            AdoSql sqllevel = new AdoSql();
-            DataTable dtlevel = sqllevel.admincheck(Session["Useradmin"].ToString());
-            if (dtlevel.Rows[0]["user_level"].ToString() != "0")
-            {
-
-                Response.Write("<script>alert('权限不够,你不能操作该模块!');window.location.href='manager.aspx'</script>");
-                return;
-            }
-
             AdoSql sqlnas = new AdoSql();
             DataTable dt = sqlnas.readnas();
             GridView1.DataSource = dt;

@@ -49,8 +49,14 @@ namespace brivalin.sql
             command.CommandText = SqlString;
             command.CommandType = CommandType.Text;
             command.Connection.Open();
-            command.ExecuteNonQuery();
-            command.Connection.Close();
+            try
+            {
+                command.ExecuteNonQuery();
+            }
+            finally
+            {
+                command.Connection.Close();
+            }
             return true;
         }
 
@@ -62,8 +68,14 @@ namespace brivalin.sql
             command.CommandType = CommandType.Text;
             command.Parameters.AddRange(parameters);
             command.Connection.Open();
-            command.ExecuteNonQuery();
-            command.Connection.Close();
+            try
+            {
+                command.ExecuteNonQuery();
+            }
+            finally
+            {
+                command.Connection.Close();
+            }
             return true;
         }
 
@@ -99,6 +111,7 @@ namespace brivalin.sql
             {
                 flag = true;
             }
+            connection.Close();
             if (flag)
             {
                 return true;
@@ -151,7 +164,7 @@ namespace brivalin.sql
         public DataTable readuser(string username)
         {
             string cmdText;
-            if ((username.IndexOf("%") > 0) || (username.IndexOf("_") > 0))
+            if ((username.IndexOf("%") >= 0) || (username.IndexOf("_") >= 0))
             {
                 cmdText = "select * from user_inform where user_pppoed like @username";
                 return this.ExecuteSqlRead(cmdText, new SqlParameter[] { CreateParameter("@username", username) });
@@ -163,7 +176,7 @@ namespace brivalin.sql
         public DataTable readusername(string username)
         {
             string cmdText;
-            if ((username.IndexOf("%") > 0) || (username.IndexOf("_") > 0))
+            if ((username.IndexOf("%") >= 0) || (username.IndexOf("_") >= 0))
             {
                 cmdText = "select * from user_inform where user_name like @username";
                 return this.ExecuteSqlRead(cmdText, new SqlParameter[] { CreateParameter("@username", username) });
@@ -229,7 +242,7 @@ namespace brivalin.sql
         public DataTable readservice(string username)
         {
             string cmdText;
-            if ((username.IndexOf("%") > 0) || (username.IndexOf("_") > 0))
+            if ((username.IndexOf("%") >= 0) || (username.IndexOf("_") >= 0))
             {
                 cmdText = "select * from user_pppoe where user_name like @username order by user_enddate desc";
                 return this.ExecuteSqlRead(cmdText, new SqlParameter[] { CreateParameter("@username", username) });
@@ -240,8 +253,8 @@ namespace brivalin.sql
 
         public DataTable readservicedaoqi(DateTime tempdate0, DateTime tempdate)
         {
-            string cmdText = "select user_inform.user_name,user_inform.user_address,user_inform.user_telephone,user_inform.user_pppoed,user_inform.user_password,user_pppoe.user_begindate,user_pppoe.user_enddate,user_pppoe.user_rate from user_inform,user_pppoe where  (user_pppoe.user_enddate<='" + tempdate + "')and(user_pppoe.user_enddate>'" + tempdate0 + "')and(user_inform.user_pppoed=user_pppoe.user_name)";
-            return this.ExecuteSqlRead(cmdText);
+            string cmdText = "select user_inform.user_name,user_inform.user_address,user_inform.user_telephone,user_inform.user_pppoed,user_inform.user_password,user_pppoe.user_begindate,user_pppoe.user_enddate,user_pppoe.user_rate from user_inform,user_pppoe where  (user_pppoe.user_enddate<=@tempdate)and(user_pppoe.user_enddate>@tempdate0)and(user_inform.user_pppoed=user_pppoe.user_name)";
+            return this.ExecuteSqlRead(cmdText, new SqlParameter[] { CreateParameter("@tempdate", tempdate), CreateParameter("@tempdate0", tempdate0) });
         }
 
         public DataTable readserviceid(int id)

@@ -24,6 +24,7 @@ namespace websock.sock
             {
                 
             }
+            client.Close();
         }
     }
 }
