@@ -1,41 +1,38 @@
 using System;
-using System.Collections.Generic;
 using System.Drawing;
 using System.Drawing.Drawing2D;
 using System.IO;
 using System.Linq;
 
-// Reads the code off checkcode.aspx's image as a user does: renders candidate prefixes with the page's font and brush
-// and keeps, character by character, the best match (looking one character ahead).
+// Reads the code off checkcode.aspx's image as a user does: a beam search over prefixes drawn with the page's font and brush,
+// scored by how well their pixels agree with the image.
 public static class CaptchaReader
 {
-    const string Chars = "0123456789ABCDEFGHIJKLMNOPQRSTUVWXYZ";
-
     public static string ReadCaptcha(byte[] gif)
     {
-        bool[,] img;
-        using (var bmp = new Bitmap(new MemoryStream(gif))) img = Ink(bmp);
-        int w = img.GetLength(0), h = img.GetLength(1);
-        var cache = new Dictionary<string, bool[,]>();
-        Func<string, bool[,]> render = s => cache.ContainsKey(s) ? cache[s] : (cache[s] = Render(s, w, h));
-        Func<string, int> score = s =>   // how well the last char of s matches the image, over the columns it changes
-        {
-            bool[,] ink = render(s), prev = render(s.Substring(0, s.Length - 1));
-            int x0 = w, x1 = -1, sc = 0;
-            for (int x = 0; x < w; x++) for (int y = 0; y < h; y++)
-                if (ink[x, y] != prev[x, y]) { x0 = Math.Min(x0, x); x1 = Math.Max(x1, x); }
-            for (int x = x0; x <= x1; x++) for (int y = 0; y < h; y++)
-                if (ink[x, y]) sc += img[x, y] ? 1 : -1; else if (img[x, y]) sc--;
-            return x1 < 0 ? int.MinValue / 4 : sc;
-        };
-        string code = "";
+        Color[,] img;
+        using (var bmp = new Bitmap(new MemoryStream(gif))) img = Pixels(bmp);
+        var beam = new[] { "" };
         for (int n = 0; n < 6; n++)
-            code = Chars.Select(c => code + c).OrderByDescending(score).Take(4)
-                .OrderByDescending(s => score(s) + (n < 5 ? Chars.Max(c => score(s + c)) : 0)).First();
-        return code;
+            beam = beam.SelectMany(p => "0123456789ABCDEFGHIJKLMNOPQRSTUVWXYZ".Select(c => p + c))
+                       .OrderBy(s => Cost(Render(s, img.GetLength(0), img.GetLength(1)), img, n == 5)).Take(3).ToArray();
+        return beam[0];
     }
 
-    static bool[,] Render(string s, int w, int h)
+    // Over the columns up to the candidate's last ink (all of them for the full code), skipping the 1px silver border:
+    // matched ink -1, any colour mismatch +2, so random noise pixels and the black lines cost every candidate alike.
+    static int Cost(Color[,] r, Color[,] img, bool whole)
+    {
+        int w = r.GetLength(0), h = r.GetLength(1), last = whole ? w - 2 : 0, cost = 0;
+        for (int x = 1; x < w - 1; x++) for (int y = 1; y < h - 1; y++) if (Diff(r[x, y], Color.White) > 30) last = Math.Max(last, x);
+        for (int x = 1; x <= last; x++) for (int y = 1; y < h - 1; y++)
+            cost += Diff(r[x, y], img[x, y]) > 30 ? 2 : Diff(r[x, y], Color.White) > 30 ? -1 : 0;
+        return cost;
+    }
+
+    static int Diff(Color a, Color b) { return Math.Abs(a.R - b.R) + Math.Abs(a.G - b.G) + Math.Abs(a.B - b.B); }
+
+    static Color[,] Render(string s, int w, int h)   // exactly as the site draws the code
     {
         using (var bmp = new Bitmap(w, h))
         using (var g = Graphics.FromImage(bmp))
@@ -44,19 +41,14 @@ public static class CaptchaReader
         {
             g.Clear(Color.White);
             g.DrawString(s, font, brush, 2f, 2f);
-            return Ink(bmp);
+            return Pixels(bmp);
         }
     }
 
-    // Text is blue..dark red (green ~0); white, black lines and the silver border have R≈G≈B. Border pixels are ignored.
-    static bool[,] Ink(Bitmap b)
+    static Color[,] Pixels(Bitmap b)
     {
-        var ink = new bool[b.Width, b.Height];
-        for (int x = 1; x < b.Width - 1; x++) for (int y = 1; y < b.Height - 1; y++)
-        {
-            Color c = b.GetPixel(x, y);
-            ink[x, y] = Math.Max(c.R, c.B) - c.G > 60;
-        }
-        return ink;
+        var p = new Color[b.Width, b.Height];
+        for (int x = 0; x < b.Width; x++) for (int y = 0; y < b.Height; y++) p[x, y] = b.GetPixel(x, y);
+        return p;
     }
 }
