@@ -69,8 +69,6 @@ public class _Default : Page, IRequiresSessionState
             return;
         }
         int id = Convert.ToInt32(e.CommandArgument);
-        GridViewRow parent = (GridViewRow) ((LinkButton) e.CommandSource).Parent.Parent;
-        int index = parent.RowIndex;
         // The order and the balance are read afresh: the page's cells may be stale, and the order already bought.
         DataRow user = new AdoSql().readuser(base.Session["UserSession"].ToString()).Rows[0];
         DataRow[] order = new AdoSql().readorder(base.Session["UserSession"].ToString()).Select("id=" + id);

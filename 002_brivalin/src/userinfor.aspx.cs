@@ -36,10 +36,7 @@ public class userinfor : System.Web.UI.Page, System.Web.SessionState.IRequiresSe
     }
     public static string GetClientIp()
     {
-        string UserIP = string.Empty;
-        if (string.IsNullOrEmpty(UserIP))
-            UserIP = Convert.ToString(HttpContext.Current.Request.ServerVariables["REMOTE_ADDR"]);
-        return UserIP;
+        return Convert.ToString(HttpContext.Current.Request.ServerVariables["REMOTE_ADDR"]);
     }
     //字符串ip转换成整数 
     private static int ipaddressnumber(string userip)
