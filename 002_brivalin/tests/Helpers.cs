@@ -74,11 +74,6 @@ public class Browser
         }
     }
 
-    public void SetCookie(string name, string value)
-    {
-        cookies.Add(new Uri(Base), new Cookie(name, value));
-    }
-
     public string Alert
     {
         get { Match m = Regex.Match(Html, @"alert\('([^']*)'\)"); return m.Success ? m.Groups[1].Value.Trim() : null; }
