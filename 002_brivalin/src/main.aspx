@@ -97,9 +97,6 @@
                         <asp:BoundField DataField="user_telephone" HeaderText="联系电话" />
                         <asp:BoundField DataField="user_date" HeaderText="注册日期" />
                         <asp:BoundField DataField="user_count" HeaderText="用户金额" />
-                        <asp:BoundField DataField="user_pppoed" HeaderText="宽带帐号" />
-                        <asp:BoundField DataField="user_password" HeaderText="宽带密码" />
-                        <asp:BoundField DataField="user_count" HeaderText="余额" />
                         <asp:HyperLinkField DataNavigateUrlFields="id" DataNavigateUrlFormatString="Useredit.aspx?id={0}" Text="修改密码" />
                     </Columns>
                 </asp:GridView>
@@ -123,12 +120,12 @@
                 <SelectedRowStyle BackColor="#669999" Font-Bold="True" ForeColor="White" />
                 <HeaderStyle BackColor="#006699" Font-Bold="True" ForeColor="White" />
                 <Columns>
-                    <asp:TemplateField HeaderText="取消"><ItemTemplate><asp:ImageButton ID="ImageButton1" runat="server" CommandName="DelCmd" 
-                        CommandArgument='<%# Eval("id") %>' ImageUrl="~/images/quxiao.jpg" AlternateText="删除" /></ItemTemplate></asp:TemplateField>
                     <asp:BoundField DataField="user_name" HeaderText="用户帐号" 
                         ReadOnly="True" />
                     <asp:BoundField DataField="begin_date" HeaderText="下单时间" ReadOnly="True" />
                     <asp:BoundField DataField="day" HeaderText="时长(天)" ReadOnly="True" />
+                    <asp:BoundField DataField="count" HeaderText="价格" ReadOnly="True" />
+                    <asp:BoundField DataField="rate" HeaderText="带宽" ReadOnly="True" />
                     <asp:TemplateField HeaderText="操作">
                         <ItemTemplate>
                             <asp:LinkButton CommandName="Goumai" CommandArgument='<%# DataBinder.Eval(Container.DataItem,"id")%>' ID="LinkButton1" runat="server" OnClientClick="return confirm('你确定要购买产品么,购买后订单将不可回复！');">确认购买</asp:LinkButton>
@@ -145,8 +142,8 @@
                             </ew:NavigationPane>
                         </ItemTemplate>
                     </asp:TemplateField>
-                    <asp:BoundField DataField="rate" HeaderText="带宽" ReadOnly="True" />
-                    <asp:BoundField DataField="count" HeaderText="价格" ReadOnly="True" />
+                    <asp:TemplateField HeaderText="取消"><ItemTemplate><asp:ImageButton ID="ImageButton1" runat="server" CommandName="DelCmd" 
+                        CommandArgument='<%# Eval("id") %>' ImageUrl="~/images/quxiao.jpg" AlternateText="删除" /></ItemTemplate></asp:TemplateField>
                 </Columns>
             </asp:GridView>
         </fieldset>
