@@ -1,157 +1,140 @@
 using System;
 using System.Data;
-using System.Data.SqlClient;
 using System.Web;
-using System.Web.Profile;
-using System.Web.SessionState;
+using System.Web.Security;
 using System.Web.UI;
-using System.Web.UI.HtmlControls;
 using System.Web.UI.WebControls;
-using brivalin.sql;
+using System.Web.UI.WebControls.WebParts;
+using System.Web.UI.HtmlControls;
 
-public class _Default : Page, IRequiresSessionState
+public class Default : System.Web.UI.Page, System.Web.SessionState.IRequiresSessionState
 {
-    public int cxzbios;
     protected HtmlHead Head1;
-    protected GridView GridView3;
-    protected Label Label4;
-    protected GridView GridView1;
-    protected Label Label5;
-    protected GridView GridView2;
-    protected Image Image1;
-    protected Image Image3;
-    protected DataList DataList1;
-    protected HtmlForm Form1;
-
-    protected DefaultProfile Profile
-    {
-        get
-        {
-            return (DefaultProfile)HttpContext.Current.Profile;
-            }
-    }
-
-    protected HttpApplication ApplicationInstance
-    {
-        get
-        {
-            return base.Context.ApplicationInstance;
-        }
-    }
-
-    protected void Button1_Click(object sender, EventArgs e)
-    {
-    }
-
-    protected void GridView1_RowCommand(object sender, GridViewCommandEventArgs e)
-    {
-        if (e.CommandName == "DelCmd")
-        {
-            int num = Convert.ToInt32(e.CommandArgument);
-            AdoSql sql = new AdoSql();
-            sql.ExecuteSqlWrite("delete from user_order where id=" + num + " and user_name=@username", new SqlParameter[] { new SqlParameter("@username", Convert.ToString(base.Session["UserSession"])) });
-            try
-            {
-                AdoSql sql2 = new AdoSql();
-                DataTable dataSource = sql2.readorder(base.Session["UserSession"].ToString());
-                this.GridView1.DataSource = dataSource;
-                this.GridView1.DataBind();
-                return;
-            }
-            catch
-            {
-                base.Response.Write("<script>alert('删除失败! ')</script>");
-                return;
-            }
-        }
-        if (e.CommandName != "Goumai")
-        {
-            return;
-        }
-        int id = Convert.ToInt32(e.CommandArgument);
-        // The order and the balance are read afresh: the page's cells may be stale, and the order already bought.
-        DataRow user = new AdoSql().readuser(base.Session["UserSession"].ToString()).Rows[0];
-        DataRow[] order = new AdoSql().readorder(base.Session["UserSession"].ToString()).Select("id=" + id);
-        if (order.Length == 0)
-        {
-            base.Response.Redirect("main.aspx");
-            return;
-        }
-        if (Convert.ToSingle(order[0]["count"]) > Convert.ToSingle(user["user_count"]))
-        {
-            base.Response.Write("<script>alert('对不起，你的金额不足，请充值再购买！')</script>");
-        }
-        else
-        {
-            AdoSql sql3 = new AdoSql();
-            DataTable table = sql3.readservice(base.Session["UserSession"].ToString());
-            this.GridView2.DataSource = table;
-            this.GridView2.DataBind();
-            this.cxzbios = table.Rows.Count;
-            string text = user["user_pppoed"].ToString();
-            string text2 = user["user_password"].ToString();
-            int num3 = Convert.ToInt16(order[0]["day"]);
-            DateTime now = DateTime.Now;
-            DateTime time2 = DateTime.Now;
-            if (this.cxzbios == 0)
-            {
-                now = DateTime.Now;
-                time2 = now.AddDays(num3);
-            }
-            else if (Convert.ToDateTime(this.GridView2.Rows[0].Cells[3].Text) > DateTime.Now)
-            {
-                now = Convert.ToDateTime(this.GridView2.Rows[0].Cells[3].Text);
-                time2 = now.AddDays(num3);
-            }
-            else
-            {
-                now = DateTime.Now;
-                time2 = now.AddDays(num3);
-            }
-            string text3 = order[0]["rate"].ToString();
-            float num4 = Convert.ToSingle(order[0]["count"]);
-            AdoSql sql4 = new AdoSql();
-            sql4.ExecuteSqlWrite("insert user_pppoe (user_name,user_password,user_begindate,user_enddate,user_rate,order_count,user_framedipaddress_if,user_mac_if,user_nasportid_if,user_router_if) values (@user_name,@user_password,@begindate,@enddate,@rate,@count,'0','0','0','0')", new SqlParameter[] { new SqlParameter("@user_name", text), new SqlParameter("@user_password", text2), new SqlParameter("@begindate", now), new SqlParameter("@enddate", time2), new SqlParameter("@rate", text3), new SqlParameter("@count", num4) });
-            AdoSql sql5 = new AdoSql();
-            sql5.ExecuteSqlWrite("delete from user_order where id=" + id + " and user_name=@username", new SqlParameter[] { new SqlParameter("@username", Convert.ToString(base.Session["UserSession"])) });
-            AdoSql sql6 = new AdoSql();
-            sql6.ExecuteSqlWrite("update  user_inform set user_count=user_count-@count where user_pppoed=@user_pppoed", new SqlParameter[] { new SqlParameter("@count", num4), new SqlParameter("@user_pppoed", text) });
-            base.Response.Write("<script>alert('购买产品成功,请及时享受您的服务!  ');window.location.href='main.aspx'</script>");
-        }
-    }
-
-    protected void GridView1_SelectedIndexChanged(object sender, EventArgs e)
-    {
-    }
+    protected TextBox username;
+    protected TextBox password;
+    protected TextBox TextBox3;
+    protected ImageButton ImageButton1;
+    protected Button Button1;
+    protected Button Button2;
+    protected HtmlForm form1;
 
     protected void Page_Load(object sender, EventArgs e)
     {
-        if (!this.IsPostBack || base.Session["UserSession"] == null)
+    }
+
+    public static string GetClientIp()
+    {
+        string UserIP = string.Empty;
+        if (!string.IsNullOrEmpty(HttpContext.Current.Request.ServerVariables["HTTP_VIA"]))
         {
-            AdoSql sql = new AdoSql();
-            DataTable dataSource = sql.readproduct();
-            this.DataList1.DataSource = dataSource;
-            this.DataList1.DataBind();
-            if (base.Session["UserSession"] != null)
+            UserIP = Convert.ToString(HttpContext.Current.Request.ServerVariables["HTTP_X_FORWARDED_FOR"]);
+        }
+
+        if (string.IsNullOrEmpty(UserIP))
+            UserIP = Convert.ToString(HttpContext.Current.Request.ServerVariables["REMOTE_ADDR"]);
+        return UserIP;
+    }
+
+    private static int ipaddressnumber(string userip)
+    {
+        string[] strip = userip.Split('.');
+        return Convert.ToInt16(strip[2]);
+    }
+
+
+    protected void Button1_Click1(object sender, System.EventArgs e)
+    {
+        Session["UserSession"] = null;
+        Response.Write("<script>window.close()</script>");
+    }
+    private bool ProcessSqlStr(string Str)
+    {
+        bool ReturnValue = true;
+        try
+        {
+            if (Str.Trim() != "")
             {
-                AdoSql sql2 = new AdoSql();
-                DataTable table2 = sql2.readuser(base.Session["UserSession"].ToString());
-                this.GridView3.DataSource = table2;
-                this.GridView3.DataBind();
-                AdoSql sql3 = new AdoSql();
-                DataTable table3 = sql3.readorder(base.Session["UserSession"].ToString());
-                this.GridView1.DataSource = table3;
-                this.GridView1.DataBind();
-                AdoSql sql4 = new AdoSql();
-                DataTable table4 = sql4.readservice(base.Session["UserSession"].ToString());
-                this.GridView2.DataSource = table4;
-                this.GridView2.DataBind();
-                this.cxzbios = table4.Rows.Count;
+                string SqlStr = "'¦or ¦and ¦exec ¦insert ¦select ¦delete ¦update ¦count ¦*¦chr ¦mid ¦master ¦truncate ¦char ¦declare";
+
+                string[] anySqlStr = SqlStr.Split('¦');
+
+                foreach (string ss in anySqlStr)
+                {
+                    if (Str.ToLower().IndexOf(ss) >= 0)
+                    {
+                        ReturnValue = false;
+                        break;
+                    }
+                }
+            }
+        }
+
+        catch
+        {
+
+            ReturnValue = false;
+        }
+
+        return ReturnValue;
+    }
+
+    protected void Button2_Click(object sender, System.EventArgs e)
+    {
+        Response.Write("<script>window.close()</script>");
+    }
+
+    protected void Button1_Click2(object sender, EventArgs e)
+    {
+
+        if (!ProcessSqlStr(username.Text) || username.Text.Trim() == "")
+        {
+            Response.Write("<script>alert('宽带帐户名输入错误! ')</script>");
+            username.Focus();
+            return;
+        }
+
+        if (!ProcessSqlStr(password.Text) || password.Text.Trim() == "")
+        {
+            Response.Write("<script>alert('宽带密码输入错误! ')</script>");
+            password.Focus();
+            return;
+        }
+        try
+        {
+            string CheckCode = Convert.ToString(Session["CheckCode"]);
+            Session.Remove("CheckCode");
+            if (CheckCode == "" || CheckCode.ToLower() != TextBox3.Text.ToLower())
+            {
+
+                Response.Write("<script>alert('验证码不正确，请重新输入! ')</script>");
+                return;
+            }
+        }
+        catch
+        {
+            Response.Redirect("default.aspx");
+            return;
+        }
+        try
+        {
+            brivalin.sql.AdoSql ado = new brivalin.sql.AdoSql();
+            DataTable dtref = ado.xiaoyan(username.Text.ToLower(), password.Text.ToLower());
+            if (dtref.Rows.Count == 1)
+            {
+
+                Session["UserSession"] = username.Text.ToLower();
+                Response.Redirect("main.aspx");
             }
             else
             {
-                base.Response.Redirect("Default.aspx");
+
+                Response.Write("<script>alert('请重新输入!')</script>");
+                return;
             }
+        }
+        catch
+        {
+            Response.Write("<script>alert('请重新输入!')</script>");
         }
     }
 }
