@@ -5,7 +5,6 @@ using System.Drawing.Imaging;
 using System.IO;
 using System.Security.Cryptography;
 using System.Web;
-using System.Web.Profile;
 using System.Web.SessionState;
 using System.Web.UI;
 using System.Web.UI.HtmlControls;
@@ -14,22 +13,6 @@ using System.Web.UI.WebControls;
 public class CheckCode : Page, IRequiresSessionState
 {
     protected HtmlForm form1;
-
-    protected DefaultProfile Profile
-    {
-        get
-        {
-            return (DefaultProfile)HttpContext.Current.Profile;
-            }
-    }
-
-    protected HttpApplication ApplicationInstance
-    {
-        get
-        {
-            return base.Context.ApplicationInstance;
-        }
-    }
 
     private void CreateCheckCodeImage(string checkCode)
     {
@@ -43,20 +26,20 @@ public class CheckCode : Page, IRequiresSessionState
                 graphics.Clear(Color.White);
                 for (int i = 0; i < 2; i++)
                 {
-                    int x = random.Next(image.Width);
-                    int num3 = random.Next(image.Width);
-                    int y = random.Next(image.Height);
-                    int num5 = random.Next(image.Height);
-                    graphics.DrawLine(new Pen(Color.Black), x, y, num3, num5);
+                    int x1 = random.Next(image.Width);
+                    int x2 = random.Next(image.Width);
+                    int y1 = random.Next(image.Height);
+                    int y2 = random.Next(image.Height);
+                    graphics.DrawLine(new Pen(Color.Black), x1, y1, x2, y2);
                 }
                 Font font = new Font("Arial", 12f, FontStyle.Bold);
                 LinearGradientBrush brush = new LinearGradientBrush(new Rectangle(0, 0, image.Width, image.Height), Color.Blue, Color.DarkRed, 1.2f, true);
                 graphics.DrawString(checkCode, font, brush, 2f, 2f);
                 for (int j = 0; j < 100; j++)
                 {
-                    int num6 = random.Next(image.Width);
-                    int num7 = random.Next(image.Height);
-                    image.SetPixel(num6, num7, Color.FromArgb(random.Next()));
+                    int x = random.Next(image.Width);
+                    int y = random.Next(image.Height);
+                    image.SetPixel(x, y, Color.FromArgb(random.Next()));
                 }
                 graphics.DrawRectangle(new Pen(Color.Silver), 0, 0, image.Width - 1, image.Height - 1);
                 MemoryStream stream = new MemoryStream();
@@ -82,8 +65,8 @@ public class CheckCode : Page, IRequiresSessionState
             for (int i = 0; i < 6; i++)
             {
                 random.GetBytes(buffer);
-                int num2 = BitConverter.ToInt32(buffer, 0) & int.MaxValue;
-                char ch = (num2 % 2) == 0 ? ((char) ('0' + (num2 % 10))) : ((char) ('A' + (num2 % 26)));
+                int number = BitConverter.ToInt32(buffer, 0) & int.MaxValue;
+                char ch = (number % 2) == 0 ? ((char) ('0' + (number % 10))) : ((char) ('A' + (number % 26)));
                 str = str + ch.ToString();
             }
         }

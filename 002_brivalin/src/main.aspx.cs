@@ -2,7 +2,6 @@ using System;
 using System.Data;
 using System.Data.SqlClient;
 using System.Web;
-using System.Web.Profile;
 using System.Web.SessionState;
 using System.Web.UI;
 using System.Web.UI.HtmlControls;
@@ -11,7 +10,7 @@ using brivalin.sql;
 
 public class _Default : Page, IRequiresSessionState
 {
-    public int cxzbios;
+    public int serviceCount;
     protected HtmlHead Head1;
     protected GridView GridView3;
     protected Label Label4;
@@ -23,22 +22,6 @@ public class _Default : Page, IRequiresSessionState
     protected DataList DataList1;
     protected HtmlForm Form1;
 
-    protected DefaultProfile Profile
-    {
-        get
-        {
-            return (DefaultProfile)HttpContext.Current.Profile;
-            }
-    }
-
-    protected HttpApplication ApplicationInstance
-    {
-        get
-        {
-            return base.Context.ApplicationInstance;
-        }
-    }
-
     protected void Button1_Click(object sender, EventArgs e)
     {
     }
@@ -47,9 +30,9 @@ public class _Default : Page, IRequiresSessionState
     {
         if (e.CommandName == "DelCmd")
         {
-            int num = Convert.ToInt32(e.CommandArgument);
+            int orderId = Convert.ToInt32(e.CommandArgument);
             AdoSql sql = new AdoSql();
-            sql.ExecuteSqlWrite("delete from user_order where id=" + num + " and user_name=@username", new SqlParameter[] { new SqlParameter("@username", Convert.ToString(base.Session["UserSession"])) });
+            sql.ExecuteSqlWrite("delete from user_order where id=" + orderId + " and user_name=@username", new SqlParameter[] { new SqlParameter("@username", Convert.ToString(base.Session["UserSession"])) });
             try
             {
                 AdoSql sql2 = new AdoSql();
@@ -87,35 +70,35 @@ public class _Default : Page, IRequiresSessionState
             DataTable table = sql3.readservice(base.Session["UserSession"].ToString());
             this.GridView2.DataSource = table;
             this.GridView2.DataBind();
-            this.cxzbios = table.Rows.Count;
-            string text = user["user_pppoed"].ToString();
-            string text2 = user["user_password"].ToString();
-            int num3 = Convert.ToInt16(order[0]["day"]);
-            DateTime now = DateTime.Now;
-            DateTime time2 = DateTime.Now;
-            if (this.cxzbios == 0)
+            this.serviceCount = table.Rows.Count;
+            string pppoeName = user["user_pppoed"].ToString();
+            string password = user["user_password"].ToString();
+            int days = Convert.ToInt16(order[0]["day"]);
+            DateTime beginDate;
+            DateTime endDate;
+            if (this.serviceCount == 0)
             {
-                now = DateTime.Now;
-                time2 = now.AddDays(num3);
+                beginDate = DateTime.Now;
+                endDate = beginDate.AddDays(days);
             }
             else if (Convert.ToDateTime(this.GridView2.Rows[0].Cells[3].Text) > DateTime.Now)
             {
-                now = Convert.ToDateTime(this.GridView2.Rows[0].Cells[3].Text);
-                time2 = now.AddDays(num3);
+                beginDate = Convert.ToDateTime(this.GridView2.Rows[0].Cells[3].Text);
+                endDate = beginDate.AddDays(days);
             }
             else
             {
-                now = DateTime.Now;
-                time2 = now.AddDays(num3);
+                beginDate = DateTime.Now;
+                endDate = beginDate.AddDays(days);
             }
-            string text3 = order[0]["rate"].ToString();
-            float num4 = Convert.ToSingle(order[0]["count"]);
+            string rate = order[0]["rate"].ToString();
+            float price = Convert.ToSingle(order[0]["count"]);
             AdoSql sql4 = new AdoSql();
-            sql4.ExecuteSqlWrite("insert user_pppoe (user_name,user_password,user_begindate,user_enddate,user_rate,order_count,user_framedipaddress_if,user_mac_if,user_nasportid_if,user_router_if) values (@user_name,@user_password,@begindate,@enddate,@rate,@count,'0','0','0','0')", new SqlParameter[] { new SqlParameter("@user_name", text), new SqlParameter("@user_password", text2), new SqlParameter("@begindate", now), new SqlParameter("@enddate", time2), new SqlParameter("@rate", text3), new SqlParameter("@count", num4) });
+            sql4.ExecuteSqlWrite("insert user_pppoe (user_name,user_password,user_begindate,user_enddate,user_rate,order_count,user_framedipaddress_if,user_mac_if,user_nasportid_if,user_router_if) values (@user_name,@user_password,@begindate,@enddate,@rate,@count,'0','0','0','0')", new SqlParameter[] { new SqlParameter("@user_name", pppoeName), new SqlParameter("@user_password", password), new SqlParameter("@begindate", beginDate), new SqlParameter("@enddate", endDate), new SqlParameter("@rate", rate), new SqlParameter("@count", price) });
             AdoSql sql5 = new AdoSql();
             sql5.ExecuteSqlWrite("delete from user_order where id=" + id + " and user_name=@username", new SqlParameter[] { new SqlParameter("@username", Convert.ToString(base.Session["UserSession"])) });
             AdoSql sql6 = new AdoSql();
-            sql6.ExecuteSqlWrite("update  user_inform set user_count=user_count-@count where user_pppoed=@user_pppoed", new SqlParameter[] { new SqlParameter("@count", num4), new SqlParameter("@user_pppoed", text) });
+            sql6.ExecuteSqlWrite("update  user_inform set user_count=user_count-@count where user_pppoed=@user_pppoed", new SqlParameter[] { new SqlParameter("@count", price), new SqlParameter("@user_pppoed", pppoeName) });
             base.Response.Write("<script>alert('购买产品成功,请及时享受您的服务!  ');window.location.href='main.aspx'</script>");
         }
     }
@@ -146,7 +129,7 @@ public class _Default : Page, IRequiresSessionState
                 DataTable table4 = sql4.readservice(base.Session["UserSession"].ToString());
                 this.GridView2.DataSource = table4;
                 this.GridView2.DataBind();
-                this.cxzbios = table4.Rows.Count;
+                this.serviceCount = table4.Rows.Count;
             }
             else
             {

@@ -2,7 +2,6 @@ using System;
 using System.Data;
 using System.Data.SqlClient;
 using System.Web;
-using System.Web.Profile;
 using System.Web.Security;
 using System.Web.SessionState;
 using System.Web.UI;
@@ -18,26 +17,6 @@ public class admin_Adminappend : Page, IRequiresSessionState
     protected Button Button1;
     protected Button Button2;
     protected HtmlForm form1;
-
-    public admin_Adminappend()
-    {
-    }
-
-    protected DefaultProfile Profile
-    {
-        get
-        {
-            return (DefaultProfile)HttpContext.Current.Profile;
-             }
-    }
-
-    protected HttpApplication ApplicationInstance
-    {
-        get
-        {
-            return base.Context.ApplicationInstance;
-        }
-    }
 
     protected void Page_Load(object sender, EventArgs e)
     {
@@ -89,9 +68,9 @@ public class admin_Adminappend : Page, IRequiresSessionState
         base.Response.Redirect("Manager.aspx");
     }
 
-    public static string md5(string str, int code)
+    public static string md5(string str, int length)
     {
-        if (code == 16)
+        if (length == 16)
         {
             return FormsAuthentication.HashPasswordForStoringInConfigFile(str, "MD5").ToLower().Substring(8, 16);
         }

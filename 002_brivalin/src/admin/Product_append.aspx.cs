@@ -128,7 +128,7 @@ public class admin_Product_append : System.Web.UI.Page
         try
         {
 
-            float tmpint = Convert.ToSingle(tmp);
+            Convert.ToSingle(tmp);
             return true;
 
         }

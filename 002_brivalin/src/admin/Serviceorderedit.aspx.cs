@@ -59,8 +59,7 @@ public class admin_Serviceorderedit : System.Web.UI.Page
             }
 
             AdoSql ad = new AdoSql();
-            DataTable dt = new DataTable();
-            dt = ad.readserviceid(Convert.ToInt32(Request.QueryString["id"].ToString()));
+            DataTable dt = ad.readserviceid(Convert.ToInt32(Request.QueryString["id"].ToString()));
             if (dt.Rows.Count == 1)
             {
                 TextBox1.Text = dt.Rows[0]["user_name"].ToString();
@@ -237,7 +236,7 @@ public class admin_Serviceorderedit : System.Web.UI.Page
 
         try
         {
-            DateTime tim = Convert.ToDateTime(tmp);
+            Convert.ToDateTime(tmp);
 
             return true;
         }

@@ -119,7 +119,7 @@ public class admin_Usercount : System.Web.UI.Page
         try
         {
 
-            float tmpint = Convert.ToSingle(tmp);
+            Convert.ToSingle(tmp);
             return true;
 
         }

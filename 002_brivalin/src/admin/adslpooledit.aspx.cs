@@ -2,7 +2,6 @@ using System;
 using System.Data;
 using System.Data.SqlClient;
 using System.Web;
-using System.Web.Profile;
 using System.Web.SessionState;
 using System.Web.UI;
 using System.Web.UI.HtmlControls;
@@ -18,26 +17,6 @@ public class admin_adslpooledit : Page, IRequiresSessionState
     protected Button Button1;
     protected Button Button2;
     protected HtmlForm form1;
-
-    public admin_adslpooledit()
-    {
-    }
-
-    protected DefaultProfile Profile
-    {
-        get
-        {
-            return (DefaultProfile)HttpContext.Current.Profile;
-            }
-     }
-
-    protected HttpApplication ApplicationInstance
-    {
-        get
-        {
-            return base.Context.ApplicationInstance;
-        }
-    }
 
     protected void Page_Load(object sender, EventArgs e)
     {

@@ -1,7 +1,6 @@
 using System;
 using System.Data;
 using System.Web;
-using System.Web.Profile;
 using System.Web.SessionState;
 using System.Web.UI;
 using System.Web.UI.HtmlControls;
@@ -16,26 +15,6 @@ public class admin_afterorder : Page, IRequiresSessionState
     protected Label Label2;
     protected Button Button1;
     protected HtmlForm form1;
-
-    public admin_afterorder()
-    {
-    }
-
-    protected DefaultProfile Profile
-    {
-        get
-        {
-            return (DefaultProfile)HttpContext.Current.Profile;
-            }
-     }
-
-    protected HttpApplication ApplicationInstance
-    {
-        get
-        {
-            return base.Context.ApplicationInstance;
-        }
-    }
 
     protected void Page_Load(object sender, EventArgs e)
     {
