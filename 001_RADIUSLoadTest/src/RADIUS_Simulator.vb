@@ -91,7 +91,7 @@ End Class
 
 Public Class Settings
     Public Shared Download As Integer = 10000
-    Public Shared upload As Integer = 2000
+    Public Shared Upload As Integer = 2000
     Public Shared SessionTime As Integer = 60
 End Class
 
@@ -104,7 +104,7 @@ Public Class RADIUS_Simulator
     ''' read from the same socket. Requests go out one at a time, each waiting for its reply.
     ''' </summary>
     Private MySocket As New Socket(AddressFamily.InterNetwork, SocketType.Dgram, ProtocolType.Udp)
-    Private Packet(1024) As Byte
+    Private Packet(StateObject.BUFFER_SIZE) As Byte
     Private TotalBytes As Integer
 
     'Variables for general DATA
@@ -293,12 +293,12 @@ Public Class RADIUS_Simulator
         ReDim Preserve NasIP(1)
         ' Keeps only the type and length header, then appends the first local host address. The
         ' fixed length byte 6 fits a 4-byte IPv4 address.
-        NasIP = MergeArrays(NasIP, CType(LocalHost.AddressList.GetValue(0), IPAddress).GetAddressBytes)
+        NasIP = MergeArrays(NasIP, LocalHost.AddressList(0).GetAddressBytes)
 
         ' Settings are read only here, so later changes affect only simulators created afterwards.
         ' Each value becomes 4 big-endian bytes, e.g. 2000 gives 00 00 07 D0, which makes these
         ' attributes 6 bytes.
-        InputOctets = MergeArrays(InputOctets, Int2Byte(Settings.upload))
+        InputOctets = MergeArrays(InputOctets, Int2Byte(Settings.Upload))
         OutputOctets = MergeArrays(OutputOctets, Int2Byte(Settings.Download))
         SessionTime = MergeArrays(SessionTime, Int2Byte(Settings.SessionTime))
 
@@ -307,11 +307,11 @@ Public Class RADIUS_Simulator
 
     Public Sub SendAuthRequest()
 
-        Dim Username As Byte()
+        Dim PasswordAttrib As Byte()
         Dim out As Byte()
         Dim out2 As Byte()
         Dim Len As Byte()
-        Dim PacketID As Byte()
+        Dim CodeAndID As Byte()
 
         Dim EPass() As Byte 'Encrypted password
 
@@ -325,29 +325,28 @@ Public Class RADIUS_Simulator
         EPass = EncryptPass(Me.PassW, Me.Secret, Me.RA)
         ' Encrypt pass
 
-        Username = {2, EPass.Length + 2} 'Adds the proper prefix to the encrypted password
-        ' Username holds the encrypted-password attribute (type 2), not the user name. Its length
-        ' byte counts the two header bytes, e.g. 16 encrypted bytes give 18.
-        Username = MergeArrays(Username, EPass)
+        PasswordAttrib = {2, EPass.Length + 2} 'Adds the proper prefix to the encrypted password
+        ' The attribute's length byte counts the two header bytes, e.g. 16 encrypted bytes give 18.
+        PasswordAttrib = MergeArrays(PasswordAttrib, EPass)
 
-        PacketID = {0, 0}
+        CodeAndID = {0, 0}
         ' RA is random for each request and stays in Me.RA, because EncryptPass has used it and
         ' Communicate needs it to verify the reply.
-        out = MergeArrays(Me.RA, Me.UserIDAttrib, Username, Me.NasIP, Me.NasPort, Me.NasPortType, Me.ServiceType, Me.FramedProtocol)
+        out = MergeArrays(Me.RA, Me.UserIDAttrib, PasswordAttrib, Me.NasIP, Me.NasPort, Me.NasPortType, Me.ServiceType, Me.FramedProtocol)
         ' out already begins with the 16-byte RA, so only the 4 header bytes are added.
         ' BitConverter gives little-endian bytes, and the reverse puts them in network order, e.g.
         ' 60 becomes 00 3C.
         Len = BitConverter.GetBytes(CType((out.Length + 4), Int16))
         Array.Reverse(Len)
 
-        PacketID(0) = 1
+        CodeAndID(0) = 1
         ' Access Req
         Me.PacketID += 1
         ' Identifiers run 1 to 254, then 0, then 1 again, so 255 is never sent. All three request
         ' kinds share this counter.
         If Me.PacketID > 254 Then Me.PacketID = 0
-        PacketID(1) = Me.PacketID
-        out2 = MergeArrays(PacketID, Len, out) 'Adds all variables into proper language for requested particulars
+        CodeAndID(1) = Me.PacketID
+        out2 = MergeArrays(CodeAndID, Len, out) 'Adds all variables into proper language for requested particulars
 
         Me.Communicate(out2, Me.m_AuthPort, False)
 
@@ -358,7 +357,7 @@ Public Class RADIUS_Simulator
         Dim MyMD5 As System.Security.Cryptography.MD5CryptoServiceProvider
         Dim out As Byte()
         Dim out2 As Byte()
-        Dim PacketID As Byte()
+        Dim CodeAndID As Byte()
         Dim SessionId As Byte()
         Dim AcctStatus() As Byte
         Dim Len As Byte()
@@ -373,7 +372,7 @@ Public Class RADIUS_Simulator
         ' The session id is the counter as ASCII decimal text, e.g. 12 gives {44, 4, 49, 50}.
         SessionId = {44, Me.SessionIDValue.ToString.Length + 2}
         SessionId = MergeArrays(SessionId, Encoding.ASCII.GetBytes(Me.SessionIDValue.ToString))
-        PacketID = {0, 0}
+        CodeAndID = {0, 0}
 
         Me.RA = New Byte(15) {}
 
@@ -384,16 +383,16 @@ Public Class RADIUS_Simulator
         ' inserted after hashing.
         Len = BitConverter.GetBytes(CType((out.Length + 20), Int16))
         Array.Reverse(Len)
-        PacketID(0) = 4
+        CodeAndID(0) = 4
         ' Acct Start
         Me.PacketID += 1
         If Me.PacketID > 254 Then Me.PacketID = 0
-        PacketID(1) = Me.PacketID
+        CodeAndID(1) = Me.PacketID
         ' Accounting authenticator: MD5 of code, identifier, length, sixteen zero bytes,
         ' attributes and secret. It replaces RA so Communicate checks the reply against it, so RA
         ' must not change between here and that check.
-        Me.RA = MyMD5.ComputeHash(MergeArrays(PacketID, Len, Me.RA, out, Me.Secret))
-        out2 = MergeArrays(PacketID, Len, Me.RA, out)
+        Me.RA = MyMD5.ComputeHash(MergeArrays(CodeAndID, Len, Me.RA, out, Me.Secret))
+        out2 = MergeArrays(CodeAndID, Len, Me.RA, out)
         ' True marks a start, because starts and stops share code 4 and Communicate counts them
         ' separately.
         Me.Communicate(out2, Me.m_AccPort, True)
@@ -405,7 +404,7 @@ Public Class RADIUS_Simulator
         Dim MyMD5 As System.Security.Cryptography.MD5CryptoServiceProvider
         Dim out As Byte()
         Dim out2 As Byte()
-        Dim PacketID As Byte()
+        Dim CodeAndID As Byte()
         Dim SessionId As Byte()
         Dim EndStatus() As Byte
         Dim Len As Byte()
@@ -413,7 +412,7 @@ Public Class RADIUS_Simulator
         EndStatus = {40, 6, 0, 0, 0, 2}
         SessionId = {44, Me.SessionIDValue.ToString.Length + 2}
         SessionId = MergeArrays(SessionId, Encoding.ASCII.GetBytes(Me.SessionIDValue.ToString))
-        PacketID = {0, 0}
+        CodeAndID = {0, 0}
 
         Me.RA = New Byte(15) {}
         ' Reset the RA
@@ -425,14 +424,14 @@ Public Class RADIUS_Simulator
                           SessionId, Me.Authentic, Me.SessionTime, Me.TerminateCause)
         Len = BitConverter.GetBytes(CType((out.Length + 20), Int16))
         Array.Reverse(Len)
-        PacketID(0) = 4
+        CodeAndID(0) = 4
         ' 4-> Acct Request
 
         Me.PacketID += 1
         If Me.PacketID > 254 Then Me.PacketID = 0
-        PacketID(1) = Me.PacketID
-        Me.RA = MyMD5.ComputeHash(MergeArrays(PacketID, Len, Me.RA, out, Me.Secret))
-        out2 = MergeArrays(PacketID, Len, Me.RA, out)
+        CodeAndID(1) = Me.PacketID
+        Me.RA = MyMD5.ComputeHash(MergeArrays(CodeAndID, Len, Me.RA, out, Me.Secret))
+        out2 = MergeArrays(CodeAndID, Len, Me.RA, out)
         Me.Communicate(out2, Me.m_AccPort, False)
     End Sub
 
@@ -465,14 +464,13 @@ Public Class RADIUS_Simulator
         ' Map serverip and authport to an EndPoint
         Try
             Me.MySocket.SendTo(OutData, EndPoint)
-        Catch Exception As SocketException
-            Throw New Exception("Cannot send data.", Exception)
+        Catch ex As SocketException
+            Throw New Exception("Cannot send data.", ex)
         End Try
 
         ReDim Me.Packet(-1)
         ' Clear the packet before receiving.
-        Dim FromEndPoint2 As New IPEndPoint(IPAddress.Any, PortNumber)
-        Dim FromEndPoint As EndPoint = FromEndPoint2
+        Dim FromEndPoint As EndPoint = New IPEndPoint(IPAddress.Any, PortNumber)
         Dim state As StateObject
         ' Create State Object
 
@@ -492,18 +490,18 @@ Public Class RADIUS_Simulator
             If allDone.WaitOne(10000, False) = False Then Throw New Exception("Timeout")
             ' Pauses untill a receive is completed. Timeout is set to 10000 ms.
             If Me.Packet.Length = 0 Then Throw New Exception("No packet")
-        Catch ThreadExecption As ThreadInterruptedException
+        Catch ex As ThreadInterruptedException
             ' Rethrown unwrapped so Tester's interrupt handler ends its loop without a message
             ' box.
-            Throw ThreadExecption
-        Catch Exception As Exception
-            Throw New Exception("Cannot receive data.", Exception)
+            Throw ex
+        Catch ex As Exception
+            Throw New Exception("Cannot receive data.", ex)
         End Try
 
         ServerRA = New Byte(15) {}
         ' Initialize to required length
-        PacketType = CType(Me.Packet(0), Integer)
-        PacketID = CType(Me.Packet(1), Integer)
+        PacketType = Me.Packet(0)
+        PacketID = Me.Packet(1)
         TotalLength = Me.Packet(2) * 256 + Me.Packet(3)
         ' Length is in network byte order
         Array.Copy(Me.Packet, 4, ServerRA, 0, 16)
@@ -545,8 +543,7 @@ Public Class RADIUS_Simulator
 
         Dim state As StateObject = CType(ar.AsyncState, StateObject)
         Dim UdpSocket As Socket = state.workSocket
-        Dim FromEndPoint2 As New IPEndPoint(IPAddress.Any, 0)
-        Dim FromEndPoint As EndPoint = FromEndPoint2
+        Dim FromEndPoint As EndPoint = New IPEndPoint(IPAddress.Any, 0)
 
         Try
             Me.TotalBytes = UdpSocket.EndReceiveFrom(ar, FromEndPoint)
@@ -557,7 +554,7 @@ Public Class RADIUS_Simulator
             ReDim Preserve Me.Packet(Me.TotalBytes - 1)
             Me.allDone.Set()
             ' Allow communicate sub to complete
-        Catch Exception As SocketException
+        Catch ex As SocketException
             ' Thrown here it would end the process, so the wait is released with Packet empty.
             Me.allDone.Set()
         End Try

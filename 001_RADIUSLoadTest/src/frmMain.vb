@@ -19,7 +19,7 @@ Public Class frmMain
 
     Dim Running As Boolean = False
     ''' <summary>
-    ''' Holds the simulators whose counters RefreshLables sums.
+    ''' Holds the simulators whose counters RefreshLabels sums.
     ''' </summary>
     Dim Rads As New Collection()
     Dim Testers As New Collection()
@@ -86,8 +86,8 @@ Public Class frmMain
                 SetPanels(False)
                 RefreshTimer.Start()
                 'Lets just make sure user is not cracy, or at leat our stuff is not buggy.
-                If CInt(Connections.Text) > 20 Then
-                    Connections.Text = "20"
+                If CInt(Connections.Text) > Connections.Maximum Then
+                    Connections.Text = CStr(Connections.Maximum)
                 End If
                 'Create  multiple simulator Objects and spawn threads to test
                 Dim Counter As Integer
@@ -131,7 +131,7 @@ Public Class frmMain
             MsgBox("Unable to communicate with RADIUS Server. " & Ex.Message)
         End Try
         ' Counters are read before the simulator is removed, so this send is added to the labels.
-        RefreshLables()
+        RefreshLabels()
         SetPanels(True)
         Rads.Remove(1)
     End Sub
@@ -150,7 +150,7 @@ Public Class frmMain
             Running = False
             MsgBox("Unable to communicate with RADIUS Server. " & Ex.Message)
         End Try
-        RefreshLables()
+        RefreshLabels()
         SetPanels(True)
         Rads.Remove(1)
     End Sub
@@ -169,7 +169,7 @@ Public Class frmMain
             Running = False
             MsgBox("Unable to communicate with RADIUS Server. " & Ex.Message)
         End Try
-        RefreshLables()
+        RefreshLabels()
         SetPanels(True)
         Rads.Remove(1)
     End Sub
@@ -256,7 +256,7 @@ Public Class frmMain
     End Sub
 
     'Updates counter stats
-    Private Sub RefreshLables()
+    Private Sub RefreshLabels()
         Dim oRad As RADIUS_Simulator
         Dim AuthRequestsCounter As Long
         Dim AccStartCounter As Long
@@ -284,7 +284,7 @@ Public Class frmMain
 
     'Timer for stress/auto mode
     Private Sub RefreshTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefreshTimer.Tick
-        RefreshLables()
+        RefreshLabels()
     End Sub
 
     'Close all threads and collections

@@ -16,7 +16,7 @@ Public Class frmValues
 
     Private Sub frmValues_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         txtSessionTime.Text = Settings.SessionTime.ToString
-        txtUpload.Text = Settings.upload.ToString
+        txtUpload.Text = Settings.Upload.ToString
         txtDownload.Text = Settings.Download.ToString
     End Sub
 
@@ -39,7 +39,7 @@ Public Class frmValues
         End If
         ' CInt rounds fractional input to the nearest even integer, so "2.5" stores 2.
         Settings.SessionTime = CInt(txtSessionTime.Text)
-        Settings.upload = CInt(txtUpload.Text)
+        Settings.Upload = CInt(txtUpload.Text)
         Settings.Download = CInt(txtDownload.Text)
         Me.Close()
     End Sub
