@@ -20,6 +20,7 @@ logdir = $D
 run_dir = $D
 libdir = /usr/lib/freeradius
 pidfile = $D/radiusd.pid
+max_requests = 65536   # a load test floods it; the default drops requests of the tests that follow
 log {
   destination = files
   file = $D/radius.log

@@ -1,4 +1,4 @@
-' Jobs R1-R13 of part 001 against the FreeRADIUS of scripts/radius.sh on 127.0.0.1 (secret loadsecret, user loadtest/loadpass).
+' The load test driven against the FreeRADIUS of scripts/radius.sh on 127.0.0.1 (secret loadsecret, user loadtest/loadpass).
 Public Class LoadTestTests
     Const Secret As String = "loadsecret"
     Shared ReadOnly ConfigFile As String = AppDomain.CurrentDomain.BaseDirectory & "LoadTest.Config"
@@ -85,7 +85,7 @@ Public Class LoadTestTests
                         End Function)
     End Function
 
-    <Fact> Sub R1_StartWithoutConfigFillsFirstLocalAddress()
+    <Fact> Sub StartWithoutConfigFillsFirstLocalAddress()
         IO.File.Delete(ConfigFile)
         Dim f As New frmMain()
         f.Show()
@@ -94,7 +94,7 @@ Public Class LoadTestTests
         Assert.Equal("1812", f.txtAuthPort.Text)
     End Sub
 
-    <Fact> Sub R2_AccessRequestAccepted()
+    <Fact> Sub AccessRequestAccepted()
         Dim f = NewForm()
         Click(f, "btnSendAuth_Click")
         Assert.Equal({"1", "1", "0"}, {f.lblAuthRequests.Text, f.lblAuthAccept.Text, f.lblAuthReject.Text})
@@ -107,26 +107,26 @@ Public Class LoadTestTests
         Assert.Equal({"1", "0", "1"}, {f.lblAuthRequests.Text, f.lblAuthAccept.Text, f.lblAuthReject.Text})
     End Sub
 
-    <Fact> Sub R3_AccountingStartAcked()
+    <Fact> Sub AccountingStartAcked()
         Dim f = NewForm()
         Click(f, "btnAccStart_Click")
         Assert.Equal({"1", "0", "1"}, {f.lblAccStart.Text, f.lblAccStop.Text, f.lblAccACK.Text})
     End Sub
 
-    <Fact> Sub R4_AccountingStopAcked()
+    <Fact> Sub AccountingStopAcked()
         Dim f = NewForm()
         Click(f, "btnAccStop_Click")
         Assert.Equal({"0", "1", "1"}, {f.lblAccStart.Text, f.lblAccStop.Text, f.lblAccACK.Text})
     End Sub
 
-    <Fact> Sub R5_AccountingValuesOkStoresAndStopCarriesThem()
+    <Fact> Sub AccountingValuesOkStoresAndStopCarriesThem()
         Dim f = NewForm()
         OnDialog(Of frmValues)(Sub(v)
                                    v.txtSessionTime.Text = "123" : v.txtUpload.Text = "456" : v.txtDownload.Text = "789"
                                    Click(v, "btnOK_Click")
                                End Sub)
         Click(f, "btnValues_Click")
-        Assert.Equal({123, 456, 789}, {Settings.SessionTime, Settings.upload, Settings.Download})
+        Assert.Equal({123, 456, 789}, {Settings.SessionTime, Settings.Upload, Settings.Download})
         Dim port As Integer
         Dim req = Peer(5, True, port)
         f.txtAccPort.Text = port.ToString()
@@ -146,7 +146,7 @@ Public Class LoadTestTests
         Assert.Equal(before, Settings.SessionTime)
     End Sub
 
-    <Fact> Sub R6_TimerModeSendsCheckedKindsUntilStopped()
+    <Fact> Sub TimerModeSendsCheckedKindsUntilStopped()
         Dim f = NewForm()
         f.chkAuth.Checked = True : f.Speed.Value = 0.2D
         Click(f, "btnStart_Click")
@@ -158,7 +158,7 @@ Public Class LoadTestTests
         Assert.Equal({"0", "0"}, {f.lblAccStart.Text, f.lblAuthReject.Text})
     End Sub
 
-    <Fact> Sub R7_NonStopThreadsWithUserSuffixesUntilStopped()
+    <Fact> Sub NonStopThreadsWithUserSuffixesUntilStopped()
         Dim f = NewForm()
         f.RadioFast.Checked = True : f.Connections.Value = 2 : f.txtTotalUsers.Text = "3" : f.chkAuth.Checked = True
         Click(f, "btnStart_Click")
@@ -171,7 +171,7 @@ Public Class LoadTestTests
         Assert.Equal("0", f.lblAuthReject.Text) ' loadtest0..2 / loadpass0..2 exist, so the suffix went on both
     End Sub
 
-    <Fact> Sub R8_FailingSendMailsTheBody()
+    <Fact> Sub FailingSendMailsTheBody()
         Dim f = NewForm()
         Dim mail = SmtpPeer()
         f.txtAuthPort.Text = "0" ' sending to port 0 fails at once
@@ -194,7 +194,7 @@ Public Class LoadTestTests
         Assert.True(CInt(f.lblAuthRequests.Text) >= 4)
     End Sub
 
-    <Fact> Sub R9_ResetCountersZeroesLabels()
+    <Fact> Sub ResetCountersZeroesLabels()
         Dim f = NewForm()
         Click(f, "btnSendAuth_Click")
         Click(f, "btnClear_Click")
@@ -203,7 +203,7 @@ Public Class LoadTestTests
         Next
     End Sub
 
-    <Fact> Sub R10_AboutOpensAndCloses()
+    <Fact> Sub AboutOpensAndCloses()
         Dim f = NewForm()
         Dim shown = ""
         OnDialog(Of frmAbout)(Sub(a)
@@ -214,7 +214,7 @@ Public Class LoadTestTests
         Assert.Equal("RADIUSLoadTest Version 1.0.0.0", shown)
     End Sub
 
-    <Fact> Sub R11_SettingsSavedAndShownAtNextStart()
+    <Fact> Sub SettingsSavedAndShownAtNextStart()
         Dim f = NewForm()
         f.txtEmailServer.Text = "127.0.0.1" : f.txtEmailFrom.Text = "a@test" : f.txtEmailTo.Text = "b@test" : f.txtEmailBody.Text = "body"
         Invoke(f, "SaveSettings")
@@ -230,7 +230,7 @@ Public Class LoadTestTests
     End Sub
 
     ' The packet-kind check (a message box) applies to starting only: a running test stops with none checked.
-    <Fact> Sub R12_StopNeedsNoPacketKind()
+    <Fact> Sub StopNeedsNoPacketKind()
         Dim f = NewForm()
         f.chkAuth.Checked = True
         Click(f, "btnStart_Click")
@@ -240,7 +240,7 @@ Public Class LoadTestTests
         Assert.True(f.grpSettings.Enabled)
     End Sub
 
-    <Fact> Sub R13_ModeRadiosSwitchGroups()
+    <Fact> Sub ModeRadiosSwitchGroups()
         Dim f = NewForm()
         f.RadioFast.Checked = True
         Assert.Equal({False, True, True}, {f.grpTimer.Enabled, f.Connections.Enabled, f.lblConnections.Enabled})

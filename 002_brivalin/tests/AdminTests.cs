@@ -4,7 +4,7 @@ using System.Linq;
 using System.Text.RegularExpressions;
 using Xunit;
 
-// Administrator side (admin/), jobs A1–A13 of GAPS.md, driven over HTTP as a browser would.
+// Administrator side (admin/), driven over HTTP as a browser would.
 public class AdminTests
 {
     const string Refused = "权限不够,你不能操作该模块!";
@@ -92,7 +92,7 @@ public class AdminTests
     }
 
     [Fact]
-    public void A1_LoginAndEveryPageSendsVisitorsWithoutSessionToLogin()
+    public void LoginAndEveryPageSendsVisitorsWithoutSessionToLogin()
     {
         var b = new Browser();
         foreach (string page in new[] { "Adminappend.aspx", "Adminmanger.aspx", "Countlog.aspx", "Product.aspx", "Product_append.aspx",
@@ -110,7 +110,7 @@ public class AdminTests
     }
 
     [Fact]
-    public void A2_SuperAdminAddsAdministratorWhoThenLogsIn()
+    public void SuperAdminAddsAdministratorWhoThenLogsIn()
     {
         var b = Login();
         b.Get("admin/Adminmanger.aspx");
@@ -127,7 +127,7 @@ public class AdminTests
     }
 
     [Fact]
-    public void A3_ProductPublishedWithRateAndHtmlContentThenDeleted()
+    public void ProductPublishedWithRateAndHtmlContentThenDeleted()
     {
         string rate = NewRate(), name = Db.Unique("p");
         var b = Login();
@@ -148,7 +148,7 @@ public class AdminTests
     }
 
     [Fact]
-    public void A4_AddressPoolAddedEditedAndDeleted()
+    public void AddressPoolAddedEditedAndDeleted()
     {
         string rate = Db.Unique("r");
         var b = Login();
@@ -169,7 +169,7 @@ public class AdminTests
     }
 
     [Fact]
-    public void A5_NasAddedListedAndDeleted()
+    public void NasAddedListedAndDeleted()
     {
         string place = Db.Unique("n");
         var b = Login();
@@ -185,7 +185,7 @@ public class AdminTests
     }
 
     [Fact]
-    public void A6_CustomerEditedServiceFollowsAndNoticeSent()
+    public void CustomerEditedServiceFollowsAndNoticeSent()
     {
         string account = Db.Unique("u"), renamed = Db.Unique("v");
         int id = NewCustomer(account, "admin");
@@ -210,7 +210,7 @@ public class AdminTests
     }
 
     [Fact]
-    public void A6_DuplicateAccountNameRefused()
+    public void DuplicateAccountNameRefused()
     {
         string taken = Db.Unique("u"), account = Db.Unique("u");
         NewCustomer(taken, "admin");
@@ -223,7 +223,7 @@ public class AdminTests
     }
 
     [Fact]
-    public void A7_AccountRechargedAndLogged()
+    public void AccountRechargedAndLogged()
     {
         string account = Db.Unique("u");
         NewCustomer(account, "admin", 5);
@@ -248,7 +248,7 @@ public class AdminTests
     }
 
     [Fact]
-    public void A8_CountlogByAdminAndDates_PagedAndDeletable()
+    public void CountlogByAdminAndDates_PagedAndDeletable()
     {
         string manager = NewAdmin(1), account = Db.Unique("u");
         for (int i = 0; i < 11; i++)
@@ -266,7 +266,7 @@ public class AdminTests
     }
 
     [Fact]
-    public void A9_RechargeCardsListed()
+    public void RechargeCardsListed()
     {
         string card = Db.Unique("c");
         Db.Exec("insert into count_card (card_number,card_pass,card_count,card_enddate,card_stat) values (@p0,'x',30,@p1,'新卡')", card, DateTime.Now.AddDays(30));
@@ -276,7 +276,7 @@ public class AdminTests
     }
 
     [Fact]
-    public void A10_OrdersPagedAndDeleted()
+    public void OrdersPagedAndDeleted()
     {
         string account = Db.Unique("u");
         for (int i = 0; i < 11; i++)
@@ -293,7 +293,7 @@ public class AdminTests
     }
 
     [Fact]
-    public void A11_ServiceEditedThenTurnedIntoBackOrder()
+    public void ServiceEditedThenTurnedIntoBackOrder()
     {
         string account = Db.Unique("u"), rate = NewRate();
         NewCustomer(account, "admin");
@@ -330,7 +330,7 @@ public class AdminTests
     }
 
     [Fact]
-    public void A11_BackOrderOfExpiredServiceRefused_BadDateRefused()
+    public void BackOrderOfExpiredServiceRefused_BadDateRefused()
     {
         string account = Db.Unique("u");
         NewCustomer(account, "admin");
@@ -346,7 +346,7 @@ public class AdminTests
     }
 
     [Fact]
-    public void A12_AccountServicesListedAndDeletedWithNotice()
+    public void AccountServicesListedAndDeletedWithNotice()
     {
         string account = Db.Unique("u");
         int id = NewService(account, NewRate(), DateTime.Now.AddDays(10));
@@ -363,7 +363,7 @@ public class AdminTests
     }
 
     [Fact]
-    public void A13_BackOrdersGoToPageEditExpiryDelete()
+    public void BackOrdersGoToPageEditExpiryDelete()
     {
         string last = null;
         for (int i = 0; i < 11; i++)

@@ -5,7 +5,7 @@ using System.Text.RegularExpressions;
 using brivalin.sql;
 using Xunit;
 
-// Customer side (jobs U1-U14 of GAPS.md) driven over HTTP like a browser.
+// Customer side driven over HTTP like a browser.
 public class UserTests
 {
     // Registers a new customer at regnet.aspx; the browser is then logged in as that customer.
@@ -52,7 +52,7 @@ public class UserTests
     }
 
     [Fact]
-    public void U1_CheckCodeIsGifKeptInTheSession()
+    public void CheckCodeIsGifKeptInTheSession()
     {
         var b = new Browser();
         Assert.StartsWith("GIF8", b.Get("checkcode.aspx"));
@@ -63,7 +63,7 @@ public class UserTests
     }
 
     [Fact]
-    public void U2_RegisterCreatesCustomerAndLogsIn()
+    public void RegisterCreatesCustomerAndLogsIn()
     {
         string user = Db.Unique("u");
         var b = Register(user, name: "张三丰", address: "北京市海淀区");
@@ -80,7 +80,7 @@ public class UserTests
     }
 
     [Fact]
-    public void U2_DuplicateAccountRefused()
+    public void DuplicateAccountRefused()
     {
         string user = Db.Unique("u");
         var b = Register(user);
@@ -92,7 +92,7 @@ public class UserTests
     }
 
     [Fact]
-    public void U2_PasswordMismatchRefused()
+    public void PasswordMismatchRefused()
     {
         string user = Db.Unique("u");
         var b = new Browser();
@@ -103,7 +103,7 @@ public class UserTests
     }
 
     [Fact]
-    public void U3_LoginGoesToMain()
+    public void LoginGoesToMain()
     {
         string user = Db.Unique("u");
         Register(user);
@@ -113,7 +113,7 @@ public class UserTests
     }
 
     [Fact]
-    public void U3_WrongCaptchaOrPasswordRefused()
+    public void WrongCaptchaOrPasswordRefused()
     {
         string user = Db.Unique("u");
         Register(user);
@@ -130,7 +130,7 @@ public class UserTests
     }
 
     [Fact]
-    public void U4_MainShowsProductsOwnDetailsAndLinks()
+    public void MainShowsProductsOwnDetailsAndLinks()
     {
         var anonymous = new Browser();
         anonymous.Get("main.aspx");
@@ -148,7 +148,7 @@ public class UserTests
     }
 
     [Fact]
-    public void U5_CancelOwnOrderDeletesThatOrder()
+    public void CancelOwnOrderDeletesThatOrder()
     {
         string user = Db.Unique("u");
         var b = Register(user);
@@ -162,7 +162,7 @@ public class UserTests
     }
 
     [Fact]
-    public void U6_BuyOrderAddsServiceAfterRunningOneAndLowersBalance()
+    public void BuyOrderAddsServiceAfterRunningOneAndLowersBalance()
     {
         string user = Db.Unique("u");
         var b = Register(user);
@@ -184,7 +184,7 @@ public class UserTests
 
     // The purchase reads the order and the balance from the database, not from the page, and only with a session.
     [Fact]
-    public void U6_StalePageBuysOnceAtTheCurrentBalance()
+    public void StalePageBuysOnceAtTheCurrentBalance()
     {
         string user = Db.Unique("u");
         var b = Register(user, "p&w");
@@ -206,7 +206,7 @@ public class UserTests
     }
 
     [Fact]
-    public void U6_BalanceTooLowRefused()
+    public void BalanceTooLowRefused()
     {
         string user = Db.Unique("u");
         var b = Register(user);
@@ -219,7 +219,7 @@ public class UserTests
     }
 
     [Fact]
-    public void U7_OrderProductWhenLoggedIn()
+    public void OrderProductWhenLoggedIn()
     {
         string user = Db.Unique("u"), product = Db.Unique("p");
         Db.Exec("insert into product (product_name,product_rate,product_count,product_content,product_time) values (@p0,'6M',120,'text',60)", product);
@@ -253,7 +253,7 @@ public class UserTests
     }
 
     [Fact]
-    public void U8_RechargeWithCard()
+    public void RechargeWithCard()
     {
         string user = Db.Unique("u"), card = Card(50, DateTime.Now.AddDays(30));
         var b = Register(user);
@@ -265,7 +265,7 @@ public class UserTests
     }
 
     [Fact]
-    public void U8_WrongCaptchaUnknownUsedAndExpiredCardsRefused()
+    public void WrongCaptchaUnknownUsedAndExpiredCardsRefused()
     {
         string user = Db.Unique("u"), card = Card(50, DateTime.Now.AddDays(30));
         var b = Register(user);
@@ -286,7 +286,7 @@ public class UserTests
     }
 
     [Fact]
-    public void U9_ChangeOwnPasswordNotifies()
+    public void ChangeOwnPasswordNotifies()
     {
         string user = Db.Unique("u");
         var b = Register(user);
@@ -306,7 +306,7 @@ public class UserTests
     }
 
     [Fact]
-    public void U10_LogPagesByTen()
+    public void LogPagesByTen()
     {
         string user = Db.Unique("u");
         var b = Register(user);
@@ -321,7 +321,7 @@ public class UserTests
     }
 
     [Fact]
-    public void U11_OnlineServiceAtVisitorsAddress()
+    public void OnlineServiceAtVisitorsAddress()
     {
         string user = Db.Unique("s");
         Db.Exec("update user_pppoe set user_stat=0 where user_framedipaddress='127.0.0.1'");
@@ -333,7 +333,7 @@ public class UserTests
     }
 
     [Fact]
-    public void U12_ServiceLoginChangesServicePassword()
+    public void ServiceLoginChangesServicePassword()
     {
         string user = Db.Unique("s");
         Service(user, "old1", DateTime.Now.AddDays(5));
@@ -358,7 +358,7 @@ public class UserTests
     }
 
     [Fact]
-    public void U13_LoginBoxLogsInAndOut()
+    public void LoginBoxLogsInAndOut()
     {
         string user = Db.Unique("u");
         Register(user);
@@ -374,7 +374,7 @@ public class UserTests
     }
 
     [Fact]
-    public void U14_GoumaiorderRedirectsToDefault()
+    public void GoumaiorderRedirectsToDefault()
     {
         var b = new Browser();
         b.Get("Goumaiorder.aspx");
@@ -383,7 +383,7 @@ public class UserTests
     }
 }
 
-// A14: the AdoSql reads that no page calls return the rows put in.
+// The AdoSql reads that no page calls return the rows put in.
 public class AdoSqlReads
 {
     [Fact]
